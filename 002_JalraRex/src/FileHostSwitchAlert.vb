@@ -1,0 +1,15 @@
+Public Class FileHostSwitchAlert
+
+    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
+        ' Saved only on OK, so cancelling keeps the earlier warning choice unchanged.
+        Jaldelin.RunSettings.SuppressDropIOWarning = chkDoNotWarn.Checked
+        Me.DialogResult = Windows.Forms.DialogResult.OK
+        Me.Close()
+    End Sub
+
+    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
+        Me.DialogResult = Windows.Forms.DialogResult.Cancel
+        Me.Close()
+    End Sub
+
+End Class
