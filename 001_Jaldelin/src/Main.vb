@@ -124,6 +124,14 @@ Public Class Main
                     RunSettings.NetworkAdminMode = True
                 End If
 
+                ' Offer to become the default mail program, unless the user said not to ask.
+                If Not RunSettings.NetworkAdminMode AndAlso RunSettings.PromptWhenNotDefault AndAlso Not RunSettings.DefaultPersonalMailApp Then
+                    WriteLog("Not the default mail program, asking..")
+                    If DefaultMailAlert.ShowDialog(Me) = DialogResult.OK Then
+                        RunSettings.DefaultPersonalMailApp = True
+                    End If
+                End If
+
                 ' The alert shows only when AlertTray is on and StartTray off; the dialog's
                 ' choices are kept only on OK.
                 If RunSettings.AlertTray And Not RunSettings.StartTray Then

@@ -319,6 +319,232 @@ Public Class Handler
 
 #Region " Internal posting code "
 
+    ''' <summary>
+    ''' Creates the message of a /MAPI or mailto call through the chosen account. Exit code 0 on
+    ''' success, 100 when cancelled or failed; the working folder is removed and the program ends.
+    ''' </summary>
+    Private Sub doLogin()
+        Try
+            Environment.ExitCode = 100 'cancel send unless the message is created
+            If checkPreconfigured() OrElse chooseAccount(True) Then
+                parseConfig(RunSettings.Account.Login(RunSettings.Account.Credentials))
+
+                Dim content As MessageContent = readMessage()
+                If Not prepareAttachments(content) Then Return
+
+                RaiseEvent OnPreSend(content)
+                Dim msg As IMessage = RunSettings.Factory.GetMessageClass()
+                msg.Account = RunSettings.Account
+                msg.Content = content
+                msg.Progress = AddressOf handleProgressUpdate
+                If msg.Send() Then Environment.ExitCode = 0
+                RaiseEvent OnPostSend()
+            End If
+
+        Catch ex As Net.WebException
+            RunSettings.WriteLog(RunSettings.LogLevels.Standard, ex.ToString)
+            ShowMessageBox(ex.Message, My.Resources.ErrorString, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            If RunSettings.ForceDebug Then ShowForm(New ErrorAlert, True)
+            Environment.ExitCode = 100 'cancel send
+
+        Catch ex As ManagedException
+            RunSettings.WriteLog(RunSettings.LogLevels.Standard, ex.ToString)
+            ShowMessageBox(ex.Message, My.Resources.ErrorString, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            If RunSettings.ForceDebug Then ShowForm(New ErrorAlert, True)
+            Environment.ExitCode = 100 'cancel send
+
+        Catch ex As Exception
+            RunSettings.WriteLog(RunSettings.LogLevels.Standard, ex.ToString)
+            If RunSettings.ErrorAlertEnabled Or RunSettings.ForceDebug Then
+                ShowForm(New ErrorAlert, True)
+            Else
+                ShowMessageBox(My.Resources.ErrorOccurred, My.Resources.ErrorString, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End If
+            Environment.ExitCode = 100 'cancel send
+
+        Finally
+            RunSettings.CleanupWorkingFolder()
+            Application.Exit()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The message from the working folder's message.xml (/MAPI) or from the mailto address, with
+    ''' the account's auto recipients added.
+    ''' </summary>
+    Private Function readMessage() As MessageContent
+        Dim content As New MessageContent
+        Dim args = My.Application.CommandLineArgs
+        If args(0).ToUpper(New CultureInfo("en-GB", False)) = "/MAPI" Then
+            Dim doc As New XmlDocument
+            doc.Load(RunSettings.WorkingFolder & "message.xml")
+            Dim recipients As New ArrayList
+            For Each n As XmlNode In doc.SelectNodes("/message/recipients/recipient")
+                recipients.Add(n.InnerText.Trim)
+            Next
+            If recipients.Count = 0 Then recipients.Add(doc.SelectSingleNode("/message/recipients").InnerText.Trim)
+            content.Recipients = String.Join("; ", CType(recipients.ToArray(GetType(String)), String()))
+            content.Subject = doc.SelectSingleNode("/message/subject").InnerText
+            content.Text = doc.SelectSingleNode("/message/text").InnerText
+            For Each n As XmlNode In doc.SelectNodes("/message/attachments/attachment")
+                content.Attachments.Add(n.InnerText.Trim)
+            Next
+            ' Windows fills in its own subject and text for "Send to mail recipient".
+            If RunSettings.Account.SuppressWindowsContent Then
+                content.Subject = ""
+                content.Text = ""
+            End If
+        Else
+            Dim address As String = args(args.Count - 1)
+            If address.ToLower(New CultureInfo("en-GB", False)).StartsWith("mailto:") Then address = address.Substring(7)
+            Dim parts() As String = address.Split(New Char() {"?"c}, 2)
+            content.Recipients = Uri.UnescapeDataString(parts(0))
+            If parts.Length > 1 Then
+                For Each pair As String In parts(1).Split("&"c)
+                    Dim kv() As String = pair.Split(New Char() {"="c}, 2)
+                    Dim value As String = If(kv.Length > 1, Uri.UnescapeDataString(kv(1).Replace("+", " ")), "")
+                    Select Case kv(0).ToLower(New CultureInfo("en-GB", False))
+                        Case "subject" : content.Subject = value
+                        Case "body" : content.Text = value
+                        Case "to" : content.Recipients = joinAddresses(content.Recipients, value)
+                        Case "cc" : content.CC = joinAddresses(content.CC, value)
+                        Case "bcc" : content.BCC = joinAddresses(content.BCC, value)
+                    End Select
+                Next
+            End If
+        End If
+
+        Dim id As Guid = RunSettings.Account.AccountID
+        content.Recipients = joinAddresses(content.Recipients, RunSettings.GetAccountSettingValue(id, "AutoTo"))
+        content.CC = joinAddresses(content.CC, RunSettings.GetAccountSettingValue(id, "AutoCC"))
+        content.BCC = joinAddresses(content.BCC, RunSettings.GetAccountSettingValue(id, "AutoBCC"))
+        Return content
+    End Function
+
+    Private Shared Function joinAddresses(ByVal first As String, ByVal second As String) As String
+        If String.IsNullOrEmpty(first) Then Return second
+        If String.IsNullOrEmpty(second) Then Return first
+        Return first & "; " & second
+    End Function
+
+    ''' <summary>
+    ''' Resizes images and zips as chosen, then sends the files that break the account's file policy
+    ''' or the user's file-host rules (all of them when the file host is chosen) to the file host,
+    ''' putting their addresses in the text. False when the user cancels at the warning.
+    ''' </summary>
+    Private Function prepareAttachments(ByVal content As MessageContent) As Boolean
+        Dim folder As String = RunSettings.WorkingFolder
+        If String.IsNullOrEmpty(folder) Then folder = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid.ToString) & "\"
+        IO.Directory.CreateDirectory(folder)
+
+        Dim files As New ArrayList
+        For Each path As String In content.Attachments
+            If IO.Directory.Exists(path) Then
+                ' A folder can't be attached: it goes as a zip of its own.
+                Dim zipPath As String = folder & IO.Path.GetFileName(path.TrimEnd("\"c, "/"c)) & ".zip"
+                IO.Compression.ZipFile.CreateFromDirectory(path, zipPath)
+                files.Add(zipPath)
+            ElseIf RunSettings.CurrentResize <> "Original" AndAlso Not String.IsNullOrEmpty(RunSettings.CurrentResize) AndAlso isImage(path) Then
+                files.Add(resizeImage(path, folder))
+            Else
+                files.Add(path)
+            End If
+        Next
+
+        If RunSettings.CurrentZip AndAlso files.Count > 0 Then
+            Dim zipPath As String = folder & "Attachments.zip"
+            Using zip = IO.Compression.ZipFile.Open(zipPath, IO.Compression.ZipArchiveMode.Create)
+                For Each path As String In files
+                    IO.Compression.ZipFileExtensions.CreateEntryFromFile(zip, path, IO.Path.GetFileName(path))
+                Next
+            End Using
+            files = New ArrayList(New String() {zipPath})
+        End If
+
+        Dim toHost As New ArrayList
+        If RunSettings.CurrentFileHost Then
+            toHost.AddRange(files)
+        Else
+            toHost = breaksPolicy(files, RunSettings.Account.FilePolicy)
+            For Each path As String In breaksPolicy(files, RunSettings.UserPolicy)
+                If Not toHost.Contains(path) Then toHost.Add(path)
+            Next
+            If toHost.Count > 0 AndAlso Not RunSettings.SuppressDropIOWarning Then
+                If ShowForm(New FileHostSwitchAlert, True) <> DialogResult.OK Then Return False
+            End If
+        End If
+
+        Dim links As New StringBuilder
+        For Each path As String In toHost
+            links.AppendLine(uploadToFileHost(path))
+            files.Remove(path)
+        Next
+        If links.Length > 0 Then content.Text = If(String.IsNullOrEmpty(content.Text), "", content.Text & vbCrLf & vbCrLf) & links.ToString
+
+        content.Attachments = files
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' The files that break the policy: a banned type or too large alone; all of them when together
+    ''' they are too many or too large.
+    ''' </summary>
+    Private Shared Function breaksPolicy(ByVal files As ArrayList, ByVal policy As IFilePolicy) As ArrayList
+        Dim broken As New ArrayList
+        Dim total As Long = 0
+        Dim banned As ArrayList = policy.BannedFileTypes
+        For Each path As String In files
+            Dim size As Long = New IO.FileInfo(path).Length
+            total += size
+            If (policy.CheckFileTypes AndAlso banned.Contains(IO.Path.GetExtension(path).ToLower)) OrElse
+               (policy.CheckIndividualSize AndAlso size > policy.IndividualSize * 1048576L) Then
+                broken.Add(path)
+            End If
+        Next
+        If (policy.CheckAllSize AndAlso total > policy.AllSize * 1048576L) OrElse
+           (policy.CheckNumberAttachments AndAlso files.Count > policy.MaxAttachments) Then
+            Return New ArrayList(files)
+        End If
+        Return broken
+    End Function
+
+    ''' <summary>
+    ''' Posts the file to the file host and returns the address it answers.
+    ''' </summary>
+    Private Shared Function uploadToFileHost(ByVal path As String) As String
+        Using client As New Net.WebClient
+            Dim url As String = RunSettings.ResolveAddress("http://files.vendor.example/upload?name=" & Uri.EscapeDataString(IO.Path.GetFileName(path)))
+            Return Encoding.UTF8.GetString(client.UploadData(url, "POST", IO.File.ReadAllBytes(path))).Trim
+        End Using
+    End Function
+
+    Private Shared Function isImage(ByVal path As String) As Boolean
+        Return New String() {".jpg", ".jpeg", ".png", ".bmp", ".gif"}.Contains(IO.Path.GetExtension(path).ToLower)
+    End Function
+
+    ''' <summary>
+    ''' A copy of the image in the working folder that fits the chosen size; smaller images keep
+    ''' theirs. Large, Medium, Small and Smaller are the picker's 1280x1024 to 640x480.
+    ''' </summary>
+    Private Shared Function resizeImage(ByVal path As String, ByVal folder As String) As String
+        Dim box As Size
+        Select Case RunSettings.CurrentResize
+            Case "Large" : box = New Size(1280, 1024)
+            Case "Medium" : box = New Size(1024, 768)
+            Case "Small" : box = New Size(800, 600)
+            Case Else : box = New Size(640, 480)
+        End Select
+        Dim target As String = folder & IO.Path.GetFileName(path)
+        ' Image.FromFile takes no backslash paths under Mono.
+        Using original As System.Drawing.Image = System.Drawing.Image.FromFile(path.Replace("\"c, IO.Path.DirectorySeparatorChar))
+            Dim scale As Double = Math.Min(1.0, Math.Min(box.Width / original.Width, box.Height / original.Height))
+            Using resized As New Bitmap(original, CInt(original.Width * scale), CInt(original.Height * scale))
+                resized.Save(target.Replace("\"c, IO.Path.DirectorySeparatorChar), original.RawFormat)
+            End Using
+        End Using
+        Return target
+    End Function
+
 
     Private Sub doReadMail()
         Try

@@ -180,7 +180,7 @@ Partial Class AccountSettings
         '
         Me.ctrlSendProcessingMode.Location = New System.Drawing.Point(0, 0)
         Me.ctrlSendProcessingMode.Name = "ctrlSendProcessingMode"
-        Me.ctrlSendProcessingMode.ProcessingMode = Jaldelin.OWA.RunSettings.SendProcessingMode.AllSendToMulti
+        Me.ctrlSendProcessingMode.ProcessingMode = Jaldelin.RunSettings.SendProcessingMode.AllSendToMulti
         Me.ctrlSendProcessingMode.SendCriteria = CType(resources.GetObject("ctrlSendProcessingMode.SendCriteria"), SendCriteria)
         Me.ctrlSendProcessingMode.Size = New System.Drawing.Size(375, 162)
         Me.ctrlSendProcessingMode.TabIndex = 0

@@ -86,9 +86,9 @@ Public Class AccountSetup
             params.Email = Account.Current.EmailAddress
             params.Callback = AddressOf handleAuthoriseCallback
 
-            Dim manager As New AuthenticatorManager
-
-            manager.Process(params)
+            Dim scroll As New OAuthScroll
+            scroll.Show(Me)
+            scroll.Run(params)
         End If
     End Sub
 

@@ -1,0 +1,5 @@
+''' <summary>
+''' Named by IAuthenticatorManager.SetAuthenticator; holds nothing.
+''' </summary>
+Public Class Authenticator
+End Class

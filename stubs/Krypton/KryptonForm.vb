@@ -1,0 +1,60 @@
+' Stand-in for the ComponentFactory.Krypton.Toolkit library: the form and the panel.
+Imports System.ComponentModel
+
+''' <summary>
+''' A form whose background comes from the global palette.
+''' </summary>
+Public Class KryptonForm
+    Inherits Form
+    Implements IPaletteUser
+
+    Public Sub New()
+        KryptonManager.Register(Me)
+    End Sub
+
+    Private Sub ApplyPalette() Implements IPaletteUser.ApplyPalette
+        BackColor = KryptonManager.CurrentGlobalPalette.PanelClient.Color1
+        Invalidate(True)
+    End Sub
+End Class
+
+''' <summary>
+''' A panel that paints the palette's background for its PanelBackStyle.
+''' </summary>
+Public Class KryptonPanel
+    Inherits Panel
+    Implements IPaletteUser, ISupportInitialize
+
+    Private m_style As PaletteBackStyle = PaletteBackStyle.PanelClient
+
+    Public Sub New()
+        SetStyle(ControlStyles.ResizeRedraw Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.AllPaintingInWmPaint, True)
+        KryptonManager.Register(Me)
+    End Sub
+
+    Public Property PanelBackStyle As PaletteBackStyle
+        Get
+            Return m_style
+        End Get
+        Set(ByVal value As PaletteBackStyle)
+            m_style = value
+            ApplyPalette()
+        End Set
+    End Property
+
+    Private Sub ApplyPalette() Implements IPaletteUser.ApplyPalette
+        ' The plain colour is what children with an ambient back colour take.
+        BackColor = KryptonManager.CurrentGlobalPalette.PanelBack(m_style).Color1
+        Invalidate(True)
+    End Sub
+
+    Protected Overrides Sub OnPaintBackground(ByVal e As PaintEventArgs)
+        KryptonManager.CurrentGlobalPalette.PanelBack(m_style).Fill(e.Graphics, ClientRectangle)
+    End Sub
+
+    Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+    End Sub
+
+    Public Sub EndInit() Implements ISupportInitialize.EndInit
+    End Sub
+End Class
