@@ -33,7 +33,7 @@ Partial Class ErrorAlert
         Me.lblInfo.Name = "lblInfo"
         Me.lblInfo.Size = New System.Drawing.Size(560, 36)
         Me.lblInfo.TabIndex = 0
-        Me.lblInfo.Text = "Something went wrong. The details below are also in the log file; they can help support find the cause."
+        Me.lblInfo.Text = "Something went wrong. The details below can help support find the cause."
         '
         'txtDetails
         '

@@ -300,8 +300,8 @@ Partial Public NotInheritable Class RunSettings
     ''' </summary>
     Public Shared Sub AddCustomControlToSettings(ByVal form As ISettingsForm, ByVal acc As IAccount, ByVal tabKey As String, ByVal tabName As String, ByVal content As ICustomControl)
         WriteLog("Entering RunSettings.AddCustomControlToSettings..")
-        form.CustomControls.Add(content)
         content.Account = acc
+        form.CustomControls.Add(content)
 
         Dim tabs As TabControl = findTabControl(TryCast(form, Control))
         Dim ctl As Control = TryCast(content, Control)

@@ -21,12 +21,23 @@ Partial Public NotInheritable Class RunSettings
     End Function
 
     ''' <summary>
-    ''' Opens the address (through ResolveAddress) with the user's browser or mail program.
+    ''' Opens the address (through ResolveAddress) with the user's browser or mail program; a
+    ''' failure becomes a ManagedException naming the address.
     ''' </summary>
     Public Shared Sub LaunchProcess(ByVal url As String)
         Dim target As String = ResolveAddress(url)
         WriteLog("Launching " & target)
-        Process.Start(target)
+        Try
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                ' Mono 6.8 fails to hand an address to the desktop's opener itself.
+                Process.Start(New ProcessStartInfo("xdg-open", """" & target & """") With {.UseShellExecute = False})
+            Else
+                Process.Start(target)
+            End If
+        Catch ex As ComponentModel.Win32Exception
+            WriteLog(LogLevels.Error, ex.ToString)
+            Throw New ManagedException("The address " & target & " could not be opened: " & ex.Message, ex)
+        End Try
     End Sub
 
     ''' <summary>

@@ -173,8 +173,9 @@ Public Class Options
         End Try
 
         If m_licence IsNot Nothing Then
-            m_licence.Location = New Point(0, 0)
-            m_licence.Dock = DockStyle.Fill
+            ' The panels are laid out for their own size: centred at the top, not stretched.
+            m_licence.Location = New Point(Math.Max(0, (Me.tabLicence.ClientSize.Width - m_licence.Width) \ 2), 8)
+            m_licence.Anchor = AnchorStyles.Top
             Me.tabLicence.Controls.Add(m_licence)
             Me.lblLicence.Visible = False
         Else
@@ -363,7 +364,7 @@ Public Class Options
         Else
             Dim tabs As New TabControl
             tabs.Location = New Point(0, 0)
-            tabs.Size = New Size(Math.Max(page.Width + 8, 300), page.Height + 26)
+            tabs.Dock = DockStyle.Fill
             Dim tp As New TabPage(p.Account.Factory.AccountTypeName)
             page.Location = New Point(0, 0)
             tp.Controls.Add(page)

@@ -18,7 +18,7 @@ Public Class Renew
             End If
 
             If e.Url.Scheme = Uri.UriSchemeHttp OrElse e.Url.Scheme = Uri.UriSchemeHttps OrElse e.Url.Scheme = Uri.UriSchemeMailto Then
-                System.Diagnostics.Process.Start(sUrl)
+                LaunchProcess(sUrl)
             End If
         End If
     End Sub

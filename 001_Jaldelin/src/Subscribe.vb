@@ -11,7 +11,7 @@ Public Class Subscribe
             ' Only http, https and mailto links go to Process.Start; any other scheme is simply
             ' blocked.
             If e.Url.Scheme = Uri.UriSchemeHttp OrElse e.Url.Scheme = Uri.UriSchemeHttps OrElse e.Url.Scheme = Uri.UriSchemeMailto Then
-                System.Diagnostics.Process.Start(e.Url.ToString)
+                LaunchProcess(e.Url.ToString)
             End If
         End If
     End Sub
