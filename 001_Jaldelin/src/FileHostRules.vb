@@ -19,7 +19,7 @@ Public Class FileHostRules
         Dim tempBannedFileTypes As ArrayList = RunSettings.UserPolicy.BannedFileTypes
         ' Shown joined by "; ", which the OK handler's pattern splits again, so an unedited list
         ' saves unchanged.
-        ExcludedFileTypes = String.Join("; ", tempBannedFileTypes.ToArray(GetType(String)))
+        ExcludedFileTypes = String.Join("; ", CType(tempBannedFileTypes.ToArray(GetType(String)), String()))
         txtRFileTypes.Text = ExcludedFileTypes
 
         chkRLookInside.Checked = RunSettings.UserPolicy.LookInsideArchives

@@ -88,7 +88,7 @@ Partial Class Options
         Me.tabOptions.Location = New System.Drawing.Point(8, 8)
         Me.tabOptions.Name = "tabOptions"
         Me.tabOptions.SelectedIndex = 0
-        Me.tabOptions.Size = New System.Drawing.Size(708, 480)
+        Me.tabOptions.Size = New System.Drawing.Size(774, 480)
         Me.tabOptions.TabIndex = 0
         '
         'tabAccounts
@@ -101,7 +101,7 @@ Partial Class Options
         Me.tabAccounts.Location = New System.Drawing.Point(4, 22)
         Me.tabAccounts.Name = "tabAccounts"
         Me.tabAccounts.Padding = New System.Windows.Forms.Padding(3)
-        Me.tabAccounts.Size = New System.Drawing.Size(700, 454)
+        Me.tabAccounts.Size = New System.Drawing.Size(766, 454)
         Me.tabAccounts.TabIndex = 0
         Me.tabAccounts.Text = "Accounts"
         Me.tabAccounts.UseVisualStyleBackColor = True
@@ -117,7 +117,7 @@ Partial Class Options
         Me.lstAccounts.Location = New System.Drawing.Point(6, 6)
         Me.lstAccounts.MultiSelect = False
         Me.lstAccounts.Name = "lstAccounts"
-        Me.lstAccounts.Size = New System.Drawing.Size(250, 410)
+        Me.lstAccounts.Size = New System.Drawing.Size(300, 410)
         Me.lstAccounts.SmallImageList = Me.imlAccounts
         Me.lstAccounts.TabIndex = 0
         Me.lstAccounts.UseCompatibleStateImageBehavior = False
@@ -126,12 +126,12 @@ Partial Class Options
         'colName
         '
         Me.colName.Text = "Account"
-        Me.colName.Width = 150
+        Me.colName.Width = 190
         '
         'colType
         '
         Me.colType.Text = "Type"
-        Me.colType.Width = 90
+        Me.colType.Width = 100
         '
         'imlAccounts
         '
@@ -144,7 +144,7 @@ Partial Class Options
         Me.btnAdd.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.btnAdd.Location = New System.Drawing.Point(6, 423)
         Me.btnAdd.Name = "btnAdd"
-        Me.btnAdd.Size = New System.Drawing.Size(72, 23)
+        Me.btnAdd.Size = New System.Drawing.Size(80, 23)
         Me.btnAdd.TabIndex = 1
         Me.btnAdd.Text = "Add..."
         Me.btnAdd.UseVisualStyleBackColor = True
@@ -153,9 +153,9 @@ Partial Class Options
         '
         Me.btnRemove.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.btnRemove.Enabled = False
-        Me.btnRemove.Location = New System.Drawing.Point(84, 423)
+        Me.btnRemove.Location = New System.Drawing.Point(92, 423)
         Me.btnRemove.Name = "btnRemove"
-        Me.btnRemove.Size = New System.Drawing.Size(72, 23)
+        Me.btnRemove.Size = New System.Drawing.Size(80, 23)
         Me.btnRemove.TabIndex = 2
         Me.btnRemove.Text = "Remove"
         Me.btnRemove.UseVisualStyleBackColor = True
@@ -164,9 +164,9 @@ Partial Class Options
         '
         Me.btnDefault.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.btnDefault.Enabled = False
-        Me.btnDefault.Location = New System.Drawing.Point(162, 423)
+        Me.btnDefault.Location = New System.Drawing.Point(178, 423)
         Me.btnDefault.Name = "btnDefault"
-        Me.btnDefault.Size = New System.Drawing.Size(94, 23)
+        Me.btnDefault.Size = New System.Drawing.Size(128, 23)
         Me.btnDefault.TabIndex = 3
         Me.btnDefault.Text = "Make default"
         Me.btnDefault.UseVisualStyleBackColor = True
@@ -178,9 +178,9 @@ Partial Class Options
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.pnlSettings.AutoScroll = True
         Me.pnlSettings.Controls.Add(Me.lblNoAccount)
-        Me.pnlSettings.Location = New System.Drawing.Point(264, 6)
+        Me.pnlSettings.Location = New System.Drawing.Point(314, 6)
         Me.pnlSettings.Name = "pnlSettings"
-        Me.pnlSettings.Size = New System.Drawing.Size(430, 440)
+        Me.pnlSettings.Size = New System.Drawing.Size(446, 440)
         Me.pnlSettings.TabIndex = 4
         '
         'lblNoAccount
@@ -189,7 +189,7 @@ Partial Class Options
         Me.lblNoAccount.Location = New System.Drawing.Point(0, 0)
         Me.lblNoAccount.Name = "lblNoAccount"
         Me.lblNoAccount.Padding = New System.Windows.Forms.Padding(20)
-        Me.lblNoAccount.Size = New System.Drawing.Size(430, 440)
+        Me.lblNoAccount.Size = New System.Drawing.Size(446, 440)
         Me.lblNoAccount.TabIndex = 0
         Me.lblNoAccount.Text = "There is no account yet. Choose Add... to set up the account to send mail from."
         Me.lblNoAccount.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
@@ -209,7 +209,7 @@ Partial Class Options
         Me.tabGeneral.Location = New System.Drawing.Point(4, 22)
         Me.tabGeneral.Name = "tabGeneral"
         Me.tabGeneral.Padding = New System.Windows.Forms.Padding(3)
-        Me.tabGeneral.Size = New System.Drawing.Size(700, 454)
+        Me.tabGeneral.Size = New System.Drawing.Size(766, 454)
         Me.tabGeneral.TabIndex = 1
         Me.tabGeneral.Text = "General"
         Me.tabGeneral.UseVisualStyleBackColor = True
@@ -220,7 +220,7 @@ Partial Class Options
         Me.grpStartup.Controls.Add(Me.chkAlertTray)
         Me.grpStartup.Location = New System.Drawing.Point(8, 8)
         Me.grpStartup.Name = "grpStartup"
-        Me.grpStartup.Size = New System.Drawing.Size(335, 76)
+        Me.grpStartup.Size = New System.Drawing.Size(370, 76)
         Me.grpStartup.TabIndex = 0
         Me.grpStartup.TabStop = False
         Me.grpStartup.Text = "Start-up"
@@ -254,7 +254,7 @@ Partial Class Options
         Me.grpAttachments.Controls.Add(Me.btnFileHostRules)
         Me.grpAttachments.Location = New System.Drawing.Point(8, 92)
         Me.grpAttachments.Name = "grpAttachments"
-        Me.grpAttachments.Size = New System.Drawing.Size(335, 140)
+        Me.grpAttachments.Size = New System.Drawing.Size(370, 140)
         Me.grpAttachments.TabIndex = 1
         Me.grpAttachments.TabStop = False
         Me.grpAttachments.Text = "Attachments in new baskets"
@@ -312,9 +312,9 @@ Partial Class Options
         Me.grpAccountPicker.Controls.Add(Me.lblTimeout)
         Me.grpAccountPicker.Controls.Add(Me.numTimeout)
         Me.grpAccountPicker.Controls.Add(Me.lblSeconds)
-        Me.grpAccountPicker.Location = New System.Drawing.Point(355, 8)
+        Me.grpAccountPicker.Location = New System.Drawing.Point(390, 8)
         Me.grpAccountPicker.Name = "grpAccountPicker"
-        Me.grpAccountPicker.Size = New System.Drawing.Size(335, 76)
+        Me.grpAccountPicker.Size = New System.Drawing.Size(370, 76)
         Me.grpAccountPicker.TabIndex = 2
         Me.grpAccountPicker.TabStop = False
         Me.grpAccountPicker.Text = "Choosing the account"
@@ -359,9 +359,9 @@ Partial Class Options
         '
         Me.grpMailApp.Controls.Add(Me.chkDefaultPersonalMailApp)
         Me.grpMailApp.Controls.Add(Me.chkPromptWhenNotDefault)
-        Me.grpMailApp.Location = New System.Drawing.Point(355, 92)
+        Me.grpMailApp.Location = New System.Drawing.Point(390, 92)
         Me.grpMailApp.Name = "grpMailApp"
-        Me.grpMailApp.Size = New System.Drawing.Size(335, 76)
+        Me.grpMailApp.Size = New System.Drawing.Size(370, 76)
         Me.grpMailApp.TabIndex = 3
         Me.grpMailApp.TabStop = False
         Me.grpMailApp.Text = "Default mail program"
@@ -389,9 +389,9 @@ Partial Class Options
         'grpErrors
         '
         Me.grpErrors.Controls.Add(Me.chkErrorAlertEnabled)
-        Me.grpErrors.Location = New System.Drawing.Point(355, 176)
+        Me.grpErrors.Location = New System.Drawing.Point(390, 176)
         Me.grpErrors.Name = "grpErrors"
-        Me.grpErrors.Size = New System.Drawing.Size(335, 56)
+        Me.grpErrors.Size = New System.Drawing.Size(370, 56)
         Me.grpErrors.TabIndex = 4
         Me.grpErrors.TabStop = False
         Me.grpErrors.Text = "Errors"
@@ -411,7 +411,7 @@ Partial Class Options
         Me.tabLicence.Controls.Add(Me.lblLicence)
         Me.tabLicence.Location = New System.Drawing.Point(4, 22)
         Me.tabLicence.Name = "tabLicence"
-        Me.tabLicence.Size = New System.Drawing.Size(700, 454)
+        Me.tabLicence.Size = New System.Drawing.Size(766, 454)
         Me.tabLicence.TabIndex = 2
         Me.tabLicence.Text = "Subscribe"
         Me.tabLicence.UseVisualStyleBackColor = True
@@ -422,7 +422,7 @@ Partial Class Options
         Me.lblLicence.Location = New System.Drawing.Point(0, 0)
         Me.lblLicence.Name = "lblLicence"
         Me.lblLicence.Padding = New System.Windows.Forms.Padding(20)
-        Me.lblLicence.Size = New System.Drawing.Size(700, 454)
+        Me.lblLicence.Size = New System.Drawing.Size(766, 454)
         Me.lblLicence.TabIndex = 0
         Me.lblLicence.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         Me.lblLicence.Visible = False
@@ -432,7 +432,7 @@ Partial Class Options
         Me.tabAbout.Controls.Add(Me.ctrlAbout)
         Me.tabAbout.Location = New System.Drawing.Point(4, 22)
         Me.tabAbout.Name = "tabAbout"
-        Me.tabAbout.Size = New System.Drawing.Size(700, 454)
+        Me.tabAbout.Size = New System.Drawing.Size(766, 454)
         Me.tabAbout.TabIndex = 3
         Me.tabAbout.Text = "About"
         Me.tabAbout.UseVisualStyleBackColor = True
@@ -457,7 +457,7 @@ Partial Class Options
         'btnOK
         '
         Me.btnOK.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.btnOK.Location = New System.Drawing.Point(560, 496)
+        Me.btnOK.Location = New System.Drawing.Point(626, 496)
         Me.btnOK.Name = "btnOK"
         Me.btnOK.Size = New System.Drawing.Size(75, 23)
         Me.btnOK.TabIndex = 2
@@ -468,7 +468,7 @@ Partial Class Options
         '
         Me.btnCancel.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.btnCancel.Location = New System.Drawing.Point(641, 496)
+        Me.btnCancel.Location = New System.Drawing.Point(707, 496)
         Me.btnCancel.Name = "btnCancel"
         Me.btnCancel.Size = New System.Drawing.Size(75, 23)
         Me.btnCancel.TabIndex = 3
@@ -480,7 +480,7 @@ Partial Class Options
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.CancelButton = Me.btnCancel
-        Me.ClientSize = New System.Drawing.Size(724, 528)
+        Me.ClientSize = New System.Drawing.Size(790, 528)
         Me.Controls.Add(Me.tabOptions)
         Me.Controls.Add(Me.lblSaveHint)
         Me.Controls.Add(Me.btnOK)

@@ -202,6 +202,7 @@ Public Class Options
         Me.imlAccounts.Images.Clear()
 
         Dim selected As ListViewItem = Nothing
+        Dim nameWidth As Integer = 0
         For Each p As AccountPage In m_pages
             Dim id As String = p.Account.AccountID.ToString
             Dim name As String = accountName(p)
@@ -230,8 +231,11 @@ Public Class Options
                 item.Font = New Font(Me.lstAccounts.Font, FontStyle.Bold)
             End If
             Me.lstAccounts.Items.Add(item)
+            nameWidth = Math.Max(nameWidth, TextRenderer.MeasureText(item.Text, If(item.Font, Me.lstAccounts.Font)).Width)
             If p.Account.AccountID.Equals(selectId) Then selected = item
         Next
+        ' The name column is widened to show the longest name with its icon.
+        Me.colName.Width = Math.Max(190, nameWidth + 32)
         Me.lstAccounts.EndUpdate()
 
         If selected IsNot Nothing Then

@@ -16,6 +16,18 @@ Public Class KryptonForm
         BackColor = KryptonManager.CurrentGlobalPalette.PanelClient.Color1
         Invalidate(True)
     End Sub
+
+    Private m_loaded As Boolean = False
+
+    ''' <summary>
+    ''' Load comes once, as on Windows; Mono raises it again when the window is made anew (for
+    ''' example after ShowInTaskbar changes).
+    ''' </summary>
+    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+        If m_loaded Then Return
+        m_loaded = True
+        MyBase.OnLoad(e)
+    End Sub
 End Class
 
 ''' <summary>
