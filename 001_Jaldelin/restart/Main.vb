@@ -12,7 +12,12 @@ Module Main
     Private Const WaitSeconds As Integer = 30
 
     Sub Main()
-        Dim folder As String = AppDomain.CurrentDomain.BaseDirectory
+        ' The tray program starts this one by a path with a backslash before the file name, which
+        ' Mono keeps as part of the file name: the folder is taken from the path with backslashes
+        ' turned into the platform's separator.
+        Dim location As String = System.Reflection.Assembly.GetExecutingAssembly.Location
+        location = location.Replace("\"c, Path.DirectorySeparatorChar)
+        Dim folder As String = Path.GetDirectoryName(location)
         Dim trayPath As String = Path.Combine(folder, TrayName & ".exe")
 
         ' Gives up waiting after a while and starts the tray program anyway; its single-instance
@@ -36,7 +41,9 @@ Module Main
         For Each p As Process In Process.GetProcesses
             Try
                 If p.Id = self Then Continue For
+                ' Mono may report the runtime's full path, e.g. "/usr/bin/mono-sgen".
                 Dim name As String = p.ProcessName
+                name = name.Substring(name.LastIndexOfAny(New Char() {"/"c, "\"c}) + 1)
                 If String.Equals(name, TrayName, StringComparison.OrdinalIgnoreCase) _
                         OrElse String.Equals(name, TrayName & ".exe", StringComparison.OrdinalIgnoreCase) Then
                     Return True

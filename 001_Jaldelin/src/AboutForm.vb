@@ -10,6 +10,8 @@ Public Class AboutForm
         Dim w As Integer = Math.Max(Me.ctrlAbout.Width + 24, 300)
         Dim h As Integer = Math.Max(Me.ctrlAbout.Height + 24, 150)
         Me.ClientSize = New Size(w, h + Me.pnlButtons.Height)
+        ' Enter closes the dialog rather than following the site link.
+        Me.ActiveControl = Me.btnClose
     End Sub
 
     Private Sub pnlAbout_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles pnlAbout.Resize

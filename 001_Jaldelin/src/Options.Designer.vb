@@ -232,7 +232,7 @@ Partial Class Options
         Me.chkStartTray.Name = "chkStartTray"
         Me.chkStartTray.Size = New System.Drawing.Size(160, 17)
         Me.chkStartTray.TabIndex = 0
-        Me.chkStartTray.Text = "Start Jaldelin with Windows"
+        Me.chkStartTray.Text = "Start Jaldelin when Windows starts"
         Me.chkStartTray.UseVisualStyleBackColor = True
         '
         'chkAlertTray
@@ -242,7 +242,7 @@ Partial Class Options
         Me.chkAlertTray.Name = "chkAlertTray"
         Me.chkAlertTray.Size = New System.Drawing.Size(290, 17)
         Me.chkAlertTray.TabIndex = 1
-        Me.chkAlertTray.Text = "Remind me at start-up that Jaldelin waits in the tray"
+        Me.chkAlertTray.Text = "Show the notification-area message at start-up"
         Me.chkAlertTray.UseVisualStyleBackColor = True
         '
         'grpAttachments
@@ -364,7 +364,7 @@ Partial Class Options
         Me.grpMailApp.Size = New System.Drawing.Size(370, 76)
         Me.grpMailApp.TabIndex = 3
         Me.grpMailApp.TabStop = False
-        Me.grpMailApp.Text = "Default mail program"
+        Me.grpMailApp.Text = "Default e-mail program"
         '
         'chkDefaultPersonalMailApp
         '
@@ -373,7 +373,7 @@ Partial Class Options
         Me.chkDefaultPersonalMailApp.Name = "chkDefaultPersonalMailApp"
         Me.chkDefaultPersonalMailApp.Size = New System.Drawing.Size(240, 17)
         Me.chkDefaultPersonalMailApp.TabIndex = 0
-        Me.chkDefaultPersonalMailApp.Text = "Use Jaldelin as my default mail program"
+        Me.chkDefaultPersonalMailApp.Text = "Use Jaldelin as my default e-mail program"
         Me.chkDefaultPersonalMailApp.UseVisualStyleBackColor = True
         '
         'chkPromptWhenNotDefault
@@ -477,6 +477,7 @@ Partial Class Options
         '
         'Options
         '
+        Me.AcceptButton = Me.btnOK
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.CancelButton = Me.btnCancel
