@@ -33,7 +33,19 @@ Public Class Stand
             Environment.SetEnvironmentVariable("MONO_IOMAP", "all")
             Environment.SetEnvironmentVariable("XDG_OPEN_LOG", IO.Path.Combine(ConfigDir, "browser.log"))
             Environment.SetEnvironmentVariable("PATH", IO.Path.Combine(Repo, "stubs") & ":" & Environment.GetEnvironmentVariable("PATH"))
+            ' Single-instance pipes of the programs here, not those of programs run by others.
+            Environment.SetEnvironmentVariable("TMPDIR", ConfigDir)
             IO.Directory.CreateDirectory(DataFolder)
+            ' The native stand-ins, for the tray program's forms shown in this process.
+            For Each so In {"libshell32.so", "libuser32.so"}
+                IO.File.Copy(IO.Path.Combine(ProgramFolder, so), IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, so), True)
+            Next
+            ' The forms toolkit starts on a thread that ends, so the quit message that
+            ' Application.Exit posts to that thread reaches no test's message loop.
+            Dim t As New Thread(Sub()
+                                    Using f As New Form : f.Handle.ToString() : End Using
+                                End Sub)
+            t.Start() : t.Join()
             m_services = Start("StubServices", Port & " --newest 2.0.0.0")
             AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() If Not m_services.HasExited Then m_services.Kill()
             For i As Integer = 1 To 50
@@ -48,7 +60,7 @@ Public Class Stand
         End SyncLock
     End Sub
 
-    Private Shared Function freePort() As Integer
+    Public Shared Function freePort() As Integer
         Dim l As New Sockets.TcpListener(IPAddress.Loopback, 0)
         l.Start()
         Dim p As Integer = CType(l.LocalEndpoint, IPEndPoint).Port
@@ -115,6 +127,64 @@ Public Class Stand
         End Using
     End Function
 
+    ''' <summary>A Friend or Private member of a form or control: a property's or field's value, or a method's result.</summary>
+    Public Shared Function Member(ByVal obj As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
+        Const flags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
+        If args.Length = 0 Then
+            Dim p = obj.GetType.GetProperty(name, flags)
+            If p IsNot Nothing Then Return p.GetValue(obj, Nothing)
+            Dim f = obj.GetType.GetField(name, flags)
+            If f IsNot Nothing Then Return f.GetValue(obj)
+        End If
+        Return obj.GetType.GetMethods(flags).First(Function(m) m.Name = name AndAlso m.GetParameters.Length = args.Length).Invoke(obj, args)
+    End Function
+
+    ''' <summary>
+    ''' Once a shown form matches (a modal one too: the timer ticks inside its loop), runs the
+    ''' action on it; gives up after a minute or when disposed. A message box's text: Member(form, "msgbox_text").
+    ''' </summary>
+    Public Shared Function Answer(ByVal match As Func(Of Form, Boolean), ByVal action As Action(Of Form)) As IDisposable
+        Dim t As New Windows.Forms.Timer With {.Interval = 150}
+        Dim until = DateTime.Now.AddMinutes(1)
+        AddHandler t.Tick, Sub()
+                               Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso match(x))
+                               If f Is Nothing AndAlso DateTime.Now < until Then Return
+                               t.Dispose()
+                               If f Is Nothing Then Return
+                               Try
+                                   action(f)
+                               Catch ex As Exception
+                                   ' Not into the forms' own error dialog, which would wait for a user.
+                                   Console.WriteLine(ex)
+                                   f.Close()
+                               End Try
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+
+    ''' <summary>Keeps Settings.xml and Baskets.xml as they are now and puts them back when disposed.</summary>
+    Public Shared Function Keep() As IDisposable
+        Up()
+        RunSettings.InitialiseCrypto()
+        Return New Kept
+    End Function
+
+    Private Class Kept
+        Implements IDisposable
+        Private ReadOnly m_files As New Dictionary(Of String, String)
+        Public Sub New()
+            For Each name In {"Settings.xml", "Baskets.xml"}
+                m_files(IO.Path.Combine(DataFolder, name)) = Log(name)
+            Next
+        End Sub
+        Public Sub Dispose() Implements IDisposable.Dispose
+            For Each kv In m_files
+                If kv.Value = "" Then IO.File.Delete(kv.Key) Else IO.File.WriteAllText(kv.Key, kv.Value)
+            Next
+        End Sub
+    End Class
+
     Public Shared Function Log(ByVal name As String) As String
         Dim path = IO.Path.Combine(If(name = "browser.log", ConfigDir, DataFolder), name)
         Return If(IO.File.Exists(path), IO.File.ReadAllText(path), "")
@@ -130,5 +200,52 @@ Public Class Stand
         Loop While DateTime.Now < until
         Return condition()
     End Function
-End Class
 
+    ''' <summary>A new file of random bytes with that name, in a folder of its own.</summary>
+    Public Shared Function NewFile(ByVal name As String, ByVal size As Integer) As String
+        Dim path = IO.Path.Combine(ConfigDir, "files", Guid.NewGuid.ToString("N"), name)
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(path))
+        Dim data(size - 1) As Byte
+        Call New Random().NextBytes(data)
+        IO.File.WriteAllBytes(path, data)
+        Return path
+    End Function
+
+    ''' <summary>The X window id of a child program's shown window with that title (0 if none shows within 30 s).</summary>
+    Public Shared Function Window(ByVal title As String) As Long
+        Using p = Process.Start(New ProcessStartInfo("timeout", "30 xdotool search --sync --onlyvisible --name """ & title & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim id As Long
+            Long.TryParse(p.StandardOutput.ReadLine(), id)
+            p.WaitForExit()
+            Return id
+        End Using
+    End Function
+
+    ''' <summary>Once the window shows, types the keys (xdotool names, e.g. Return) as the user would; whether it showed.</summary>
+    Public Shared Function Keys(ByVal title As String, ByVal names As String) As Boolean
+        If Window(title) = 0 Then Return False
+        Process.Start(New ProcessStartInfo("xdotool", "key " & names) With {.UseShellExecute = False}).WaitForExit()
+        Return True
+    End Function
+
+    Private Declare Function XOpenDisplay Lib "libX11.so.6" (ByVal name As IntPtr) As IntPtr
+    Private Declare Ansi Function XInternAtom Lib "libX11.so.6" (ByVal d As IntPtr, ByVal name As String, ByVal onlyIfExists As Boolean) As Long
+    Private Declare Function XSendEvent Lib "libX11.so.6" (ByVal d As IntPtr, ByVal w As Long, ByVal propagate As Boolean, ByVal mask As Long, ByVal ev() As Long) As Integer
+    Private Declare Function XCloseDisplay Lib "libX11.so.6" (ByVal d As IntPtr) As Integer
+
+    ''' <summary>
+    ''' Closes a child program's window as its title bar's close button does (WM_DELETE_WINDOW; there
+    ''' is no window manager to send it); whether it showed.
+    ''' </summary>
+    Public Shared Function CloseWindow(ByVal title As String) As Boolean
+        Dim id = Window(title)
+        If id = 0 Then Return False
+        Dim d = XOpenDisplay(IntPtr.Zero)
+        ' An XClientMessageEvent: ClientMessage, display, window, WM_PROTOCOLS, format 32, WM_DELETE_WINDOW.
+        Dim ev(23) As Long
+        ev(0) = 33 : ev(3) = d.ToInt64 : ev(4) = id : ev(5) = XInternAtom(d, "WM_PROTOCOLS", False) : ev(6) = 32 : ev(7) = XInternAtom(d, "WM_DELETE_WINDOW", False)
+        XSendEvent(d, id, False, 0, ev)
+        XCloseDisplay(d)
+        Return True
+    End Function
+End Class
