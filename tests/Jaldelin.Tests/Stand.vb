@@ -180,7 +180,15 @@ Public Class Stand
         End Sub
         Public Sub Dispose() Implements IDisposable.Dispose
             For Each kv In m_files
-                If kv.Value = "" Then IO.File.Delete(kv.Key) Else IO.File.WriteAllText(kv.Key, kv.Value)
+                ' A start's own threads may be reading the file for a moment.
+                For i = 1 To 30
+                    Try
+                        If kv.Value = "" Then IO.File.Delete(kv.Key) Else IO.File.WriteAllText(kv.Key, kv.Value)
+                        Exit For
+                    Catch ex As IO.IOException When i < 30
+                        Thread.Sleep(100)
+                    End Try
+                Next
             Next
         End Sub
     End Class

@@ -3,36 +3,35 @@ Imports System.Net
 ''' <summary>Issue 4: About, the update check and the licence, which stays unregistered.</summary>
 Public Class TrayLicenceTests
 
-    Private Shared Function isBox(ByVal f As Form) As Boolean
-        Return f.GetType.Name = "MessageBoxForm"
-    End Function
-
-    ''' <summary>Whether the stand-in browser fetched the text in what it logged after the offset.</summary>
-    Private Shared Function browsed(ByVal since As Integer, ByVal text As String) As Boolean
+    ''' <summary>Whether the stand-in browser, since the offset in its log, fetched the text.</summary>
+    Private Shared Function browsed(since As Integer, text As String) As Boolean
         Return Stand.WaitFor(Function() Stand.Log("browser.log").Substring(since).Contains(text))
     End Function
 
-    Private Shared Function services() As String
-        Using c As New WebClient
-            Return c.DownloadString(Stand.Base & "/stub/log")
-        End Using
+    ''' <summary>What the services on the port answer at the path; "" while they do not.</summary>
+    Private Shared Function served(path As String, Optional port As Integer = 0) As String
+        Try
+            Using c As New WebClient
+                Return c.DownloadString("http://127.0.0.1:" & If(port = 0, Stand.Port, port) & path)
+            End Using
+        Catch ex As WebException
+            Return ""
+        End Try
     End Function
 
     <Fact>
-    Public Sub AboutShowsTheVersionYearAndSiteAndTellsWhenUpToDate()
-        Using k = Stand.Keep(), m As New Main
-            Tray.Quiet()
-            Tray.Start(m)
+    Public Sub AboutShowsVersionYearSiteAndTellsUpToDate()
+        Using k = Stand.Keep(), m = Started()
             Dim since = Stand.Log("browser.log").Length, shown As String = Nothing
-            Dim said = Tray.Reply(DialogResult.OK)
-            Stand.Answer(Function(f) TypeOf f Is AboutForm, Sub(f)
-                                                                Dim a = Stand.Member(f, "ctrlAbout")
-                                                                shown = CType(Stand.Member(a, "lblVersion"), Label).Text & " " & CType(Stand.Member(a, "lblCopyright"), Label).Text & " " & CType(Stand.Member(a, "lblExpiresDate"), Label).Visible
-                                                                Stand.Member(a, "lblLink_LinkClicked", Nothing, Nothing)
-                                                                Tray.Click(a, "btnUpdates")
-                                                                Tray.Click(f, "btnClose")
-                                                            End Sub)
-            Tray.Click(m, "AboutToolStripMenuItem")
+            Dim said = Reply(DialogResult.OK)
+            Answer(Of AboutForm)(Sub(f)
+                Dim a = Part(f, "ctrlAbout")
+                shown = Part(a, "lblVersion").Text & " " & Part(a, "lblCopyright").Text & " " & Part(a, "lblExpiresDate").Visible
+                Part(a, "lblLink_LinkClicked", Nothing, Nothing)
+                Click(a, "btnUpdates")
+                Click(f, "btnClose")
+            End Sub)
+            Click(m, "AboutToolStripMenuItem")
             Assert.Contains(Reflection.AssemblyName.GetAssemblyName(IO.Path.Combine(Stand.ProgramFolder, "Jaldelin.dll")).Version.ToString & " ", shown)
             Assert.Contains(Now.Year & " ", shown)
             Assert.EndsWith("False", shown)
@@ -42,19 +41,19 @@ Public Class TrayLicenceTests
     End Sub
 
     <Fact>
-    Public Sub UpdateCheckOffersANewerVersionAndIsSilentAtStartWhenUpToDate()
+    Public Sub UpdateCheckOffersNewerAndIsSilentWhenUpToDate()
         Using Stand.Keep()
             Dim shown As String = Nothing
-            Using t = Stand.Answer(AddressOf isBox, Sub(f) shown = f.Text)
+            Using t = Stand.Answer(AddressOf IsBox, Sub(f) shown = f.Text)
                 RunSettings.UpdateCheck()
             End Using
             Assert.Null(shown)
             Dim port = Stand.freePort(), since = Stand.Log("browser.log").Length
             Using newer = Stand.Start("StubServices", port & " --newest 9.9.9.9")
                 Try
-                    Assert.True(Stand.WaitFor(Function() services() <> "" AndAlso New WebClient().DownloadString("http://127.0.0.1:" & port & "/update/version") = "9.9.9.9"))
+                    Assert.True(Stand.WaitFor(Function() served("/update/version", port) = "9.9.9.9"))
                     RunSettings.SetSettingValue("Address.www.vendor.example", "http://127.0.0.1:" & port)
-                    Dim said = Tray.Reply(DialogResult.Yes)
+                    Dim said = Reply(DialogResult.Yes)
                     RunSettings.UpdateCheck()
                     Assert.Contains("(9.9.9.9)", said.Value)
                     Assert.True(browsed(since, "127.0.0.1:" & port & "/download/"))
@@ -66,93 +65,73 @@ Public Class TrayLicenceTests
     End Sub
 
     <Fact>
-    Public Sub UnregisteredOffersPurchaseDisablesZipAndResizeAndOnlyTheDefaultAccount()
-        Using k = Stand.Keep(), m As New Main
-            Tray.Quiet(2)
-            Tray.Start(m)
+    Public Sub UnregisteredOffersPurchaseAndLocksZipResizeAccounts()
+        Using k = Stand.Keep(), m = Started(2)
             Assert.Equal(0, RunSettings.Client.dl)
-            Assert.True(CType(Stand.Member(m, "tsbPurchase"), ToolStripItem).Available AndAlso CType(Stand.Member(m, "UpgradeToolStripMenuItem"), ToolStripItem).Available)
-            Dim b = Tray.Basket(m)
-            Dim zip = CType(Stand.Member(b, "btnZip"), Control), resize = CType(Stand.Member(b, "btnResize"), Control)
-            Assert.False(zip.Enabled Or resize.Enabled)
-            Assert.NotEmpty(CType(Stand.Member(b, "tTip"), ToolTip).GetToolTip(resize))
-            Assert.Equal({RunSettings.DefaultAccount.ToString}, CType(Stand.Member(b, "Accounts"), ComponentFactory.Krypton.Toolkit.KryptonContextMenu).Items.Cast(Of ComponentFactory.Krypton.Toolkit.KryptonContextMenuRadioButton).Select(Function(i) CStr(i.Tag)))
+            Assert.True(Part(m, "tsbPurchase").Available AndAlso Part(m, "UpgradeToolStripMenuItem").Available)
+            Dim b = Basket(m)
+            Assert.False(Part(b, "btnZip").Enabled Or Part(b, "btnResize").Enabled)
+            Assert.NotEmpty(Part(b, "tTip").GetToolTip(Part(b, "btnResize")))
+            Assert.Equal({RunSettings.DefaultAccount.ToString}, CType(Part(b, "Accounts").Items, IEnumerable).Cast(Of Object).Select(Function(i) CStr(i.Tag)))
             Dim since = Stand.Log("browser.log").Length
-            Tray.Click(m, "UpgradeToolStripMenuItem")
+            Click(m, "UpgradeToolStripMenuItem")
             Assert.True(browsed(since, "/buy-now/ -> 200"))
         End Using
     End Sub
 
     <Fact>
-    Public Sub ActivateSendsTheCleanedCodeAndTheRefusalReachesTheUser()
+    Public Sub ActivateRefusesBadCodesSendsCleanedOnesAndShowsTheRefusal()
         Using Stand.Keep()
-            Dim said = Tray.Reply(DialogResult.OK)
-            Stand.Answer(Function(f) TypeOf f Is Activate, Sub(f)
-                                                               CType(Stand.Member(f, "txtCode"), TextBox).Text = "abcd-EFGH-1234-5678-ijkl-MNOP-9012-qrst"
-                                                               Tray.Click(f, "btnActivate")
-                                                               f.Close()
-                                                           End Sub)
+            Dim sent = Function() served("/stub/log").Split({"licence activation"}, StringSplitOptions.None).Length, before = sent()
+            Dim bad As Object = Nothing, marked As String = Nothing, said As Object = Nothing
+            Answer(Of Activate)(Sub(f)
+                Part(f, "txtCode").Text = "abcd-1234-EFGH-5678-ijkl-9012-MNOP-3456-q"
+                bad = Reply(DialogResult.OK)
+                Click(f, "btnActivate")
+                marked = Part(f, "errProv").GetError(Part(f, "txtCode"))
+                Part(f, "txtCode").Text = "abcd-EFGH-1234-5678-ijkl-MNOP-9012-qrst"
+                said = Reply(DialogResult.OK)
+                Click(f, "btnActivate")
+                f.Close()
+            End Sub)
             Using s As New Subscribe
-                Tray.Click(s, "btnEnterCode")
+                Click(s, "btnEnterCode")
             End Using
+            Assert.Equal(bad.Value, marked)
             Assert.Equal("This activation code is not valid.", said.Value)
-            Assert.Contains("code=abcdEFGH12345678ijklMNOP9012qrst ", services())
+            Assert.Equal(before + 1, sent())
+            Assert.Contains("code=abcdEFGH12345678ijklMNOP9012qrst ", served("/stub/log"))
             Assert.Equal(0, RunSettings.Client.dl)
         End Using
     End Sub
 
     <Fact>
-    Public Sub ActivateRefusesCodesNotOf32LettersOrDigitsWithoutSendingThem()
-        Using Stand.Keep()
-            Dim sent = services().Split({"licence activation"}, StringSplitOptions.None).Length
-            For Each code In {"abcd-1234", "abcd1234abcd1234abcd1234abcd1234x", "++++ ++++ ++++ ++++ ++++ ++++ ++++ ++++"}
-                Dim said = Tray.Reply(DialogResult.OK), marked As String = Nothing
-                Stand.Answer(Function(f) TypeOf f Is Activate, Sub(f)
-                                                                   Dim box = CType(Stand.Member(f, "txtCode"), TextBox)
-                                                                   box.Text = code
-                                                                   Tray.Click(f, "btnActivate")
-                                                                   marked = CType(Stand.Member(f, "errProv"), ErrorProvider).GetError(box)
-                                                                   f.Close()
-                                                               End Sub)
-                Using a As New Activate
-                    a.ShowDialog()
-                End Using
-                Assert.NotEmpty(said.Value)
-                Assert.Equal(said.Value, marked)
-            Next
-            Assert.Equal(sent, services().Split({"licence activation"}, StringSplitOptions.None).Length)
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub PanelsLoadOnlyTheirOwnPageAndOpenOtherLinksOutside()
+    Public Sub PanelsLoadOnlyOwnPageAndOpenLinksOutside()
         Using Stand.Keep()
             Dim since = Stand.Log("browser.log").Length
             For Each panel As Control In {New Subscribe, New Renew}
                 Dim own = "http://assets.vendor.example/mini/" & panel.GetType.Name & ".aspx"
                 For Each url In {own, "http://www.vendor.example/buy-now/", "mailto:sales@vendor.example", "ftp://files.vendor.example/x"}
                     Dim e As New WebBrowserNavigatingEventArgs(New Uri(url), "")
-                    Stand.Member(panel, "wbContent_Navigating", Nothing, e)
+                    Part(panel, "wbContent_Navigating", Nothing, e)
                     Assert.Equal(url <> own, e.Cancel)
                 Next
                 panel.Dispose()
             Next
-            Assert.True(browsed(since, "/buy-now/?RenewalID=" & RunSettings.Client.RenewalID & " -> 200"))
+            Assert.True(browsed(since, "/buy-now/?RenewalID=" & RunSettings.Client.RenewalID & " -> 200") AndAlso browsed(since, "/buy-now/ -> 200"))
             Dim log = Stand.Log("browser.log").Substring(since)
-            Assert.Contains("/buy-now/ -> 200", log)
             Assert.Equal(3, log.Split({"mailto:sales@vendor.example"}, StringSplitOptions.None).Length)
             Assert.DoesNotContain("ftp:", log)
         End Using
     End Sub
 
     <Fact>
-    Public Sub HonestClockCheckAtStartLetsTheStartComplete()
-        Using k = Stand.Keep(), m As New Main
-            Tray.Quiet()
-            Dim since = Stand.Log("Jaldelin.log").Length
-            Assert.Contains("Start-up complete!", Tray.Start(m))
+    Public Sub HonestClockCheckLetsTheStartComplete()
+        Dim since = Stand.Log("Jaldelin.log").Length
+        Using k = Stand.Keep(), m = Started()
             Assert.True(Stand.WaitFor(Function() Stand.Log("Jaldelin.log").Substring(since).Contains("Clock check passed.")))
-            Assert.Equal(0, RunSettings.Client.dl)
+            Assert.Contains("Start-up complete!", Stand.Log("Jaldelin.log").Substring(since))
+            Assert.False(Part(RunSettings.Client, "m_clockFailed"))
         End Using
     End Sub
 

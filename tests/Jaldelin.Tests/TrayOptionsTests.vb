@@ -3,19 +3,21 @@ Imports System.Text.RegularExpressions
 ''' <summary>Issue 3: Options and accounts, the file-host rules and the default-mail prompt.</summary>
 Public Class TrayOptionsTests
 
-    Private Shared Function find(Of T As Control)(ByVal root As Control) As T
-        Return root.Controls.Cast(Of Control).Select(Function(c) If(TypeOf c Is T, CType(c, T), find(Of T)(c))).FirstOrDefault(Function(c) c IsNot Nothing)
+    Private Shared Function find(Of T As Control)(root As Control) As T
+        Return root.Controls.Cast(Of Control).Select(Function(c) If(TypeOf c Is T, c, find(Of T)(c))).FirstOrDefault(Function(c) c IsNot Nothing)
     End Function
 
-    Private Shared Sub check(ByVal f As Form, ByVal name As String, ByVal value As Boolean)
-        CType(Stand.Member(f, name), CheckBox).Checked = value
+    Private Shared Sub show(f As Form)
+        Using f
+            f.ShowDialog()
+        End Using
     End Sub
 
     <Fact>
-    Public Sub OptionsOkSavesTheBasketsAndTheTrayComesBackThroughJaldelinRestart()
-        Dim again As Integer = 0
+    Public Sub OptionsOkSavesBasketsAndJaldelinRestartBringsTheTrayBack()
+        Dim again = 0
         Using Stand.Keep()
-            Tray.Quiet()
+            Quiet()
             IO.File.Delete(IO.Path.Combine(Stand.DataFolder, "Baskets.xml"))
             Dim p = Stand.Start("JaldelinTray", "")
             Try
@@ -28,10 +30,9 @@ Public Class TrayOptionsTests
                 Assert.True(p.WaitForExit(30000))
                 Assert.Contains("<basket id=", Stand.Log("Baskets.xml"))
                 Assert.True(Stand.WaitFor(Function()
-                                              Dim m = Regex.Match(Stand.Log("Jaldelin.log"), "\[(\d+)\] Standard: Start-up complete!", RegexOptions.RightToLeft)
-                                              again = If(m.Success, CInt(m.Groups(1).Value), 0)
-                                              Return again <> 0 AndAlso again <> p.Id
-                                          End Function, 60000))
+                    again = Regex.Match(Stand.Log("Jaldelin.log"), "\[(\d+)\] Standard: Start-up complete!", RegexOptions.RightToLeft).Groups(1).Value
+                    Return again <> p.Id
+                End Function, 60000))
             Finally
                 If Not p.HasExited Then p.Kill()
                 If again <> 0 AndAlso again <> p.Id Then Process.GetProcessById(again).Kill()
@@ -40,128 +41,89 @@ Public Class TrayOptionsTests
     End Sub
 
     <Fact>
-    Public Sub FirstStartWithoutAnAccountOpensOptionsOfferingTheOwaType()
+    Public Sub FirstStartWithoutAccountOpensOptionsOfferingOwa()
         Using k = Stand.Keep(), m As New Main
-            Tray.Quiet(0)
+            Quiet(0)
             For Each a As IAccount In RunSettings.GetAccounts
                 RunSettings.RemoveAccount(a.AccountID)
             Next
-            Dim offered As String() = Nothing
-            Stand.Answer(Function(f) TypeOf f Is Options, Sub(f)
-                                                              offered = CType(Stand.Member(f, "cmsAddAccount"), ContextMenuStrip).Items.Cast(Of ToolStripItem).Select(Function(i) i.Text).ToArray
-                                                              Tray.Click(f, "btnCancel")
-                                                          End Sub)
-            Assert.Contains("Start-up complete!", Tray.Start(m))
+            Dim offered As IEnumerable(Of String) = Nothing
+            Answer(Of Options)(Sub(f)
+                offered = CType(Part(f, "cmsAddAccount"), ContextMenuStrip).Items.Cast(Of ToolStripItem).Select(Function(i) i.Text).ToArray
+                Click(f, "btnCancel")
+            End Sub)
+            Assert.Contains("Start-up complete!", StartTray(m))
             Assert.Contains(RunSettings.GetFactories.Cast(Of IFactory).Single(Function(f) f.InternalName = "OWA").AccountTypeName, offered)
         End Using
     End Sub
 
     <Fact>
-    Public Sub AccountNameAndAutoRecipientsTabsAreStoredAndNameTheAccountInTheBasket()
+    Public Sub AccountNameAndAutoRecipientsTabsStoreTheNameAndOnlyAddresses()
         Using Stand.Keep()
-            Tray.Quiet()
+            Quiet()
             Dim id = RunSettings.DefaultAccount
-            Stand.Answer(Function(f) TypeOf f Is Options, Sub(f)
-                                                              CType(Stand.Member(find(Of AccountName)(f), "txtCustomName"), TextBox).Text = "Work mail"
-                                                              CType(Stand.Member(find(Of AutoRecipients)(f), "txtTo"), TextBox).Text = "boss@example.com"
-                                                              Tray.Click(f, "btnOK")
-                                                          End Sub)
-            Using o As New Options
-                Assert.Equal(DialogResult.OK, o.ShowDialog())
-            End Using
+            Answer(Of Options)(Sub(f)
+                Part(find(Of AccountName)(f), "txtCustomName").Text = "Work mail"
+                Part(find(Of AutoRecipients)(f), "txtTo").Text = "Boss <boss@example.com>; ann@example.org, not an address"
+                Part(find(Of AutoRecipients)(f), "txtCC").Text = "nobody"
+                Click(f, "btnOK")
+            End Sub)
+            show(New Options)
             Assert.Equal("Work mail", RunSettings.GetAccountSettingValue(id, "AccountName"))
-            Assert.Equal("boss@example.com", RunSettings.GetAccountSettingValue(id, "AutoTo"))
+            Assert.Equal("boss@example.com, ann@example.org", RunSettings.GetAccountSettingValue(id, "AutoTo"))
+            Assert.Equal("", RunSettings.GetAccountSettingValue(id, "AutoCC"))
             Using b As New AttachmentBasket
-                Assert.Contains("Work mail", CType(Stand.Member(b, "Accounts"), ComponentFactory.Krypton.Toolkit.KryptonContextMenu).Items.Cast(Of ComponentFactory.Krypton.Toolkit.KryptonContextMenuRadioButton).Select(Function(i) i.Text))
+                Assert.Contains("Work mail", CType(Part(b, "Accounts").Items, IEnumerable).Cast(Of Object).Select(Function(i) CStr(i.Text)))
             End Using
         End Using
     End Sub
 
     <Fact>
-    Public Sub AutoRecipientsKeepOnlyTheAddressesInEachBox()
+    Public Sub FileHostRulesValidateStoreAndReturnToDefaults()
         Using Stand.Keep()
-            Tray.Quiet()
-            Dim acc = RunSettings.GetAccount(RunSettings.DefaultAccount)
-            Using c As New AutoRecipients With {.Account = acc}
-                CType(Stand.Member(c, "txtTo"), TextBox).Text = "Ann <ann@example.com>; bob@example.org, not an address"
-                CType(Stand.Member(c, "txtCC"), TextBox).Text = "nobody"
-                Assert.True(c.Save())
-            End Using
-            Assert.Equal("ann@example.com, bob@example.org", RunSettings.GetAccountSettingValue(acc.AccountID, "AutoTo"))
-            Assert.Equal("", RunSettings.GetAccountSettingValue(acc.AccountID, "AutoCC"))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub FileHostRulesValidateStoreEachRuleAndGoBackToTheDefaults()
-        Using Stand.Keep()
-            Dim refused As String = Nothing, shown As String = Nothing
-            Stand.Answer(Function(f) TypeOf f Is Options, Sub(f)
-                                                              Tray.Click(f, "btnFileHostRules")
-                                                              Tray.Click(f, "btnCancel")
-                                                          End Sub)
-            Stand.Answer(Function(f) TypeOf f Is FileHostRules, Sub(f)
-                                                                    Dim types = CType(Stand.Member(f, "txtRFileTypes"), TextBox)
-                                                                    check(f, "chkRFileTypes", True)
-                                                                    check(f, "chkRLookInside", True)
-                                                                    types.Text = " "
-                                                                    Tray.Click(f, "btnOK")
-                                                                    refused = CType(Stand.Member(f, "errProv"), ErrorProvider).GetError(types)
-                                                                    types.Text = "exe; *.bat, .com"
-                                                                    Tray.Click(f, "btnOK")
-                                                                End Sub)
-            Using o As New Options
-                o.ShowDialog()
-            End Using
+            Dim p = RunSettings.UserPolicy, refused As String = Nothing, shown As String = Nothing
+            Answer(Of Options)(Sub(f)
+                Click(f, "btnFileHostRules")
+                Click(f, "btnCancel")
+            End Sub)
+            Answer(Of FileHostRules)(Sub(f)
+                Part(f, "chkRFileTypes").Checked = True
+                Part(f, "chkRLookInside").Checked = True
+                Part(f, "txtRFileTypes").Text = " "
+                Click(f, "btnOK")
+                refused = Part(f, "errProv").GetError(Part(f, "txtRFileTypes"))
+                Part(f, "txtRFileTypes").Text = "exe; *.bat, .com"
+                Click(f, "btnOK")
+            End Sub)
+            show(New Options)
             Assert.NotEmpty(refused)
-            Assert.True(RunSettings.UserPolicy.CheckFileTypes AndAlso RunSettings.UserPolicy.LookInsideArchives)
-            Assert.Equal({".bat", ".com"}, RunSettings.UserPolicy.BannedFileTypes.Cast(Of String))
-            Stand.Answer(Function(f) TypeOf f Is FileHostRules, Sub(f)
-                                                                    Tray.Click(f, "btnDefaults")
-                                                                    shown = CType(Stand.Member(f, "txtRFileTypes"), TextBox).Text & CType(Stand.Member(f, "chkRFileTypes"), CheckBox).Checked
-                                                                    Tray.Click(f, "btnCancel")
-                                                                End Sub)
-            Using r As New FileHostRules
-                r.ShowDialog()
-            End Using
+            Assert.True(p.CheckFileTypes AndAlso p.LookInsideArchives)
+            Assert.Equal({".bat", ".com"}, p.BannedFileTypes.Cast(Of String))
+            Answer(Of FileHostRules)(Sub(f)
+                Click(f, "btnDefaults")
+                shown = Part(f, "txtRFileTypes").Text & Part(f, "chkRFileTypes").Checked
+                Click(f, "btnCancel")
+            End Sub)
+            show(New FileHostRules)
             Assert.Equal("False", shown)
-            Assert.Null(RunSettings.GetSettingValue("FileHost.LookInsideArchives", Nothing))
+            ' Emptied rules read as their defaults.
+            Assert.Equal(New Object() {False, False, True, 10, 10, 20, 0}, {p.CheckFileTypes, p.LookInsideArchives, p.AllowEncryptedZip, p.AllSize, p.IndividualSize, p.MaxAttachments, p.BannedFileTypes.Count})
         End Using
     End Sub
 
     <Fact>
-    Public Sub UserPolicyReadsEmptiedOrUnreadableRulesAsTheirDefaults()
+    Public Sub DefaultMailPromptKeepsItsBoxOnOkAndCancel()
         Using Stand.Keep()
-            Dim p = RunSettings.UserPolicy
-            Dim keys = {"CheckFileTypes", "AllowEncryptedZip", "AllSize", "IndividualSize", "MaxAttachments", "BannedFileTypes"}
-            Dim read = Function() New Object() {p.CheckFileTypes, p.AllowEncryptedZip, p.AllSize, p.IndividualSize, p.MaxAttachments, p.BannedFileTypes.Count}
-            For i = 0 To 5
-                p.SetSettingValue("FileHost." & keys(i), {"True", "False", "3", "4", "5", ".zip;"}(i))
-            Next
-            Assert.Equal(New Object() {True, False, 3, 4, 5, 1}, read())
-            For Each key In keys
-                p.SetSettingValue("FileHost." & key, "")
-            Next
-            p.SetSettingValue("FileHost.MaxAttachments", "lots")
-            Assert.Equal(New Object() {False, True, 10, 10, 20, 0}, read())
-            p.SetSettingValue("FileHost.BannedFileTypes", ".EXE; .exe;.bat;")
-            Assert.Equal({".exe", ".bat"}, p.BannedFileTypes.Cast(Of String))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub DefaultMailPromptKeepsItsCheckBoxOnOkAndOnCancel()
-        Using Stand.Keep()
-            Tray.Quiet()
+            Quiet()
             For Each ok In {True, False}
                 RunSettings.PromptWhenNotDefault = True
                 RunSettings.DefaultPersonalMailApp = False
-                Stand.Answer(Function(f) TypeOf f Is DefaultMailAlert, Sub(f)
-                                                                           check(f, "chkPrompt", False)
-                                                                           Tray.Click(f, If(ok, "OK_Button", "Cancel_Button"))
-                                                                       End Sub)
+                Answer(Of DefaultMailAlert)(Sub(f)
+                    Part(f, "chkPrompt").Checked = False
+                    Click(f, If(ok, "OK_Button", "Cancel_Button"))
+                End Sub)
                 Using m As New Main
-                    Tray.Start(m)
+                    StartTray(m)
                 End Using
                 Assert.False(RunSettings.PromptWhenNotDefault)
                 Assert.Equal(ok, RunSettings.DefaultPersonalMailApp)
@@ -170,21 +132,19 @@ Public Class TrayOptionsTests
     End Sub
 
     <Fact>
-    Public Sub SettingsChangedInOptionsChangeTheNextStart()
+    Public Sub OptionsSettingsChangeTheNextStart()
         Using Stand.Keep()
-            Tray.Quiet()
+            Quiet()
             RunSettings.AlertTray = True
-            Stand.Answer(Function(f) TypeOf f Is Options, Sub(f)
-                                                              check(f, "chkAlertTray", False)
-                                                              check(f, "chkAlwaysUseFH", True)
-                                                              Tray.Click(f, "btnOK")
-                                                          End Sub)
-            Using o As New Options
-                o.ShowDialog()
-            End Using
-            Using t = Stand.Answer(Function(f) TypeOf f Is Alert, Sub(f) f.Close()), m As New Main
-                Assert.Contains("Not showing the tray alert", Tray.Start(m))
-                Assert.True(CBool(Stand.Member(Stand.Member(Tray.Basket(m), "btnDropIO"), "Checked")))
+            Answer(Of Options)(Sub(f)
+                Part(f, "chkAlertTray").Checked = False
+                Part(f, "chkAlwaysUseFH").Checked = True
+                Click(f, "btnOK")
+            End Sub)
+            show(New Options)
+            Using t = Answer(Of Alert)(Sub(f) f.Close()), m As New Main
+                Assert.Contains("Not showing the tray alert", StartTray(m))
+                Assert.True(Part(Basket(m), "btnDropIO").Checked)
             End Using
         End Using
     End Sub

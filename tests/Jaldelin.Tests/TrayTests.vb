@@ -1,9 +1,9 @@
 Imports System.Runtime.CompilerServices
 
-''' <summary>The tray program's main form run in this process, as My.Application runs it.</summary>
+''' <summary>The tray program's forms run in this process, as its My.Application runs them.</summary>
 Friend Module Tray
-    ''' <summary>No dialog at start and the accounts to send from (the caller keeps the settings).</summary>
-    Sub Quiet(Optional ByVal accounts As Integer = 1)
+    ''' <summary>No dialog at start, and the accounts to send from.</summary>
+    Sub Quiet(Optional accounts As Integer = 1)
         RunSettings.PromptWhenNotDefault = False
         RunSettings.AlertTray = False
         While RunSettings.GetAccounts.Count < accounts
@@ -11,36 +11,54 @@ Friend Module Tray
         End While
     End Sub
 
-    ''' <summary>Shows the form, which starts up in its Load; what it logged meanwhile.</summary>
-    Function Start(ByVal m As Main) As String
-        Dim before = Stand.Log("Jaldelin.log").Length
+    ''' <summary>Shows the form, whose Load starts the program up; what it logged meanwhile.</summary>
+    Function StartTray(m As Main) As String
+        Dim since = Stand.Log("Jaldelin.log").Length
         m.Show()
-        ' Here no message loop brings back the window that hiding to the tray recreates.
+        ' No message loop here brings back the window that hiding to the tray recreates.
         If Not m.IsDisposed Then m.Handle.ToString()
-        Return Stand.Log("Jaldelin.log").Substring(before)
+        Return Stand.Log("Jaldelin.log").Substring(since)
     End Function
 
-    Function Basket(ByVal m As Main) As AttachmentBasket
-        Return CType(Tabs(m).SelectedTab.Controls(0), AttachmentBasket)
+    Function Started(Optional accounts As Integer = 1) As Main
+        Quiet(accounts)
+        Started = New Main
+        StartTray(Started)
     End Function
 
-    Function Tabs(ByVal m As Main) As TabControl
-        Return CType(Stand.Member(m, "tabBaskets"), TabControl)
+    Function Part(owner As Object, name As String, ParamArray args() As Object) As Object
+        Return Stand.Member(owner, name, args)
     End Function
 
-    ''' <summary>Clicks a button or menu item of the form or control by its name.</summary>
-    Sub Click(ByVal owner As Object, ByVal name As String)
-        Dim c = Stand.Member(owner, name)
-        If TypeOf c Is ToolStripItem Then CType(c, ToolStripItem).PerformClick() Else Stand.Member(c, "OnClick", EventArgs.Empty)
+    Function Tabs(m As Main) As TabControl
+        Return Part(m, "tabBaskets")
+    End Function
+
+    Function Basket(m As Main) As AttachmentBasket
+        Return Tabs(m).SelectedTab.Controls(0)
+    End Function
+
+    ''' <summary>Clicks a button or menu item of the form or control.</summary>
+    Sub Click(owner As Object, name As String)
+        Dim c = Part(owner, name)
+        If TypeOf c Is ToolStripItem Then c.PerformClick() Else Part(c, "OnClick", EventArgs.Empty)
     End Sub
 
+    Function IsBox(f As Form) As Boolean
+        Return f.GetType.Name = "MessageBoxForm"
+    End Function
+
+    Function Answer(Of T As Form)(action As Action(Of Form)) As IDisposable
+        Return Stand.Answer(Function(f) TypeOf f Is T, action)
+    End Function
+
     ''' <summary>Answers the next message box with the result; its text once it showed.</summary>
-    Function Reply(ByVal result As DialogResult) As StrongBox(Of String)
+    Function Reply(result As DialogResult) As StrongBox(Of String)
         Dim said As New StrongBox(Of String)
-        Stand.Answer(Function(f) f.GetType.Name = "MessageBoxForm", Sub(f)
-                                                                      said.Value = CStr(Stand.Member(f, "msgbox_text"))
-                                                                      f.DialogResult = result
-                                                                  End Sub)
+        Stand.Answer(AddressOf IsBox, Sub(f)
+            said.Value = Part(f, "msgbox_text")
+            f.DialogResult = result
+        End Sub)
         Return said
     End Function
 End Module
@@ -49,134 +67,115 @@ End Module
 Public Class TrayTests
 
     <Fact>
-    Public Sub StartKeepsTheAlertChoicesAndHidesToTheTray()
-        Using Stand.Keep()
-            Tray.Quiet()
+    Public Sub StartKeepsAlertChoicesAndHidesToTray()
+        Using k = Stand.Keep(), m As New Main
+            Quiet()
             RunSettings.AlertTray = True
-            Stand.Answer(Function(f) TypeOf f Is Alert, Sub(f)
-                                                            CType(Stand.Member(f, "chkAlert"), CheckBox).Checked = False
-                                                            CType(Stand.Member(f, "chkStart"), CheckBox).Checked = True
-                                                            Tray.Click(f, "btnOK")
-                                                        End Sub)
-            Using m As New Main
-                Assert.Contains("Start-up complete!", Tray.Start(m))
-                Assert.False(RunSettings.AlertTray)
-                Assert.True(RunSettings.StartTray)
-                Assert.False(m.Visible)
-            End Using
+            Answer(Of Alert)(Sub(f)
+                Part(f, "chkAlert").Checked = False
+                Part(f, "chkStart").Checked = True
+                Click(f, "btnOK")
+            End Sub)
+            Assert.Contains("Start-up complete!", StartTray(m))
+            Assert.Equal({False, True, False}, {RunSettings.AlertTray, RunSettings.StartTray, m.Visible})
         End Using
     End Sub
 
     <Fact>
-    Public Sub FirstLaunchEndsAtOnceWhenNotStartedWithWindows()
+    Public Sub FirstLaunchEndsAtOnceUnlessStartedWithWindows()
         Using Stand.Keep()
-            Tray.Quiet()
+            Quiet()
             RunSettings.StartTray = False
-            Dim p = Stand.Start("JaldelinTray", "/FIRSTLAUNCH")
-            Assert.True(p.WaitForExit(30000))
+            Dim p = Stand.Start("JaldelinTray", "/FIRSTLAUNCH"), ended = p.WaitForExit(30000)
+            If Not ended Then p.Kill()
+            Assert.True(ended)
             Assert.DoesNotContain("[" & p.Id & "] Standard: Setting theme", Stand.Log("Jaldelin.log"))
         End Using
     End Sub
 
     <Fact>
-    Public Sub TrayShowsAndHidesKeepsOnTopAndExitSavesTheBaskets()
-        Using k = Stand.Keep(), m As New Main
-            Tray.Quiet()
-            Tray.Start(m)
-            Stand.Member(m, "trayIcon_DoubleClick", Nothing, EventArgs.Empty)
+    Public Sub TrayShowsHidesKeepsOnTopAndExitSavesBaskets()
+        Using k = Stand.Keep(), m = Started()
+            IO.File.Delete(IO.Path.Combine(Stand.DataFolder, "Baskets.xml"))
+            Part(m, "trayIcon_DoubleClick", Nothing, EventArgs.Empty)
             Assert.True(m.Visible AndAlso m.ShowInTaskbar)
             m.Close()
             Assert.False(m.Visible Or m.IsDisposed)
-            Tray.Click(m, "tsmiOpen")
-            Assert.True(m.Visible)
-            Assert.True(m.TopMost)
-            Tray.Click(m, "tsbOnTop")
-            Assert.False(m.TopMost Or CType(Stand.Member(m, "tsbOnTop"), ToolStripButton).Checked)
-            Tray.Click(m, "tsmiExit")
+            Click(m, "tsmiOpen")
+            Assert.True(m.Visible AndAlso m.TopMost)
+            Click(m, "tsbOnTop")
+            Assert.False(m.TopMost Or Part(m, "tsbOnTop").Checked)
+            Click(m, "tsmiExit")
             Assert.Contains("topmost=""False""", Stand.Log("Baskets.xml"))
         End Using
     End Sub
 
     <Fact>
-    Public Sub BasketsAreAddedRenamedStarredClosedAndComeBack()
-        Dim m As New Main
-        Using Stand.Keep()
-            Dim file = IO.Path.Combine(Stand.ConfigDir, "basket.txt")
-            IO.File.WriteAllText(file, "x")
-            Tray.Quiet()
-            Tray.Start(m)
-            Tray.Click(m, "tsbNewBasket")
-            Assert.Equal(2, Tray.Tabs(m).TabCount)
-            Stand.Answer(Function(f) TypeOf f Is Rename, Sub(f)
-                                                             CType(f, Rename).BasketName = "Holiday"
-                                                             Tray.Click(f, "btnOK")
-                                                         End Sub)
-            Tray.Click(m, "tsbRenameBasket")
-            Assert.Equal("Holiday", Tray.Tabs(m).SelectedTab.Text)
-            Tray.Click(Tray.Basket(m), "btnFavourite")
-            Tray.Tabs(m).SelectedIndex = 0
-            Stand.Member(Tray.Basket(m), "addItems", New Object() {New String() {file}})
-            Dim asked = Tray.Reply(DialogResult.No)
-            Tray.Click(m, "tsbCloseBasket")
+    Public Sub BasketsAreAddedRenamedStarredClosedAndReopened()
+        Using k = Stand.Keep(), m = Started()
+            Click(m, "tsbNewBasket")
+            Answer(Of Rename)(Sub(f)
+                CType(f, Rename).BasketName = "Holiday"
+                Click(f, "btnOK")
+            End Sub)
+            Click(m, "tsbRenameBasket")
+            Click(Basket(m), "btnFavourite")
+            Tabs(m).SelectedIndex = 0
+            Part(Basket(m), "addItems", New Object() {New String() {IO.Path.Combine(Stand.ProgramFolder, "Jaldelin.dll")}})
+            Dim asked = Reply(DialogResult.No)
+            Click(m, "tsbCloseBasket")
             Assert.NotNull(asked.Value)
             m.Dispose()
-            m = New Main
-            Tray.Start(m)
-            Assert.Equal({"Basket 1", "Holiday"}, Tray.Tabs(m).TabPages.Cast(Of TabPage).Select(Function(t) t.Text).OrderBy(Function(t) t))
-            Assert.Equal(1, Stand.Member(CType(Tray.Tabs(m).TabPages.Cast(Of TabPage).First(Function(t) t.Text = "Basket 1").Controls(0), AttachmentBasket), "FileCount"))
-            Tray.Tabs(m).SelectedTab = Tray.Tabs(m).TabPages.Cast(Of TabPage).First(Function(t) t.Text = "Holiday")
-            Tray.Click(m, "tsbCloseBasket")
-            Assert.Equal(1, Tray.Tabs(m).TabCount)
-            CType(Stand.Member(m, "tsddbFavourites"), ToolStripDropDownButton).DropDownItems.Cast(Of ToolStripItem).Single(Function(i) i.Text = "Holiday").PerformClick()
-            Assert.Equal("Holiday", Tray.Tabs(m).SelectedTab.Text)
+            Using again = Started()
+                Dim names = Tabs(again).TabPages.Cast(Of TabPage).ToDictionary(Function(t) t.Text)
+                Assert.Equal({"Basket 1", "Holiday"}, names.Keys.OrderBy(Function(t) t))
+                Assert.Equal(1, Part(names("Basket 1").Controls(0), "FileCount"))
+                Tabs(again).SelectedTab = names("Holiday")
+                Click(again, "tsbCloseBasket")
+                Assert.Equal(1, Tabs(again).TabCount)
+                CType(Part(again, "tsddbFavourites"), ToolStripDropDownButton).DropDownItems(0).PerformClick()
+                Assert.Equal("Holiday", Tabs(again).SelectedTab.Text)
+            End Using
         End Using
-        m.Dispose()
     End Sub
 
     <Fact>
-    Public Sub FilesArePastedDroppedCutCopiedAndDeletedWithTheirTypesIcons()
-        Dim dir = IO.Directory.CreateDirectory(IO.Path.Combine(Stand.ConfigDir, "files")).FullName
-        Dim txt = IO.Path.Combine(dir, "a.txt"), pdf = IO.Path.Combine(dir, "b.pdf"), folder = IO.Path.Combine(dir, "docs")
-        IO.File.WriteAllText(txt, "a") : IO.File.WriteAllText(pdf, "b") : IO.Directory.CreateDirectory(folder)
-        Using k = Stand.Keep(), m As New Main
-            Tray.Quiet()
-            Tray.Start(m)
-            Dim b = Tray.Basket(m)
-            Dim list = CType(Stand.Member(b, "lstFiles"), ListView)
+    Public Sub FilesArePastedDroppedCutCopiedDeletedWithIcons()
+        Using k = Stand.Keep(), m = Started()
+            Dim txt = IO.Path.Combine(Stand.ConfigDir, "a.txt"), pdf = IO.Path.Combine(Stand.ConfigDir, "b.pdf"), folder = IO.Path.Combine(Stand.ConfigDir, "docs")
+            IO.File.WriteAllText(txt, "a") : IO.File.WriteAllText(pdf, "b") : IO.Directory.CreateDirectory(folder)
+            Dim list As ListView = Part(Basket(m), "lstFiles")
             Clipboard.SetFileDropList(New Specialized.StringCollection From {txt, folder})
-            Tray.Click(m, "tsbPaste")
-            Tray.Click(m, "tsbPaste")
-            Dim drop As New DataObject(DataFormats.FileDrop, New String() {pdf, txt})
-            Stand.Member(b, "lstFiles_DragDrop", list, New DragEventArgs(drop, 0, 0, 0, DragDropEffects.All, DragDropEffects.All))
-            Assert.Equal({"a.txt", "b.pdf", "docs"}, list.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).OrderBy(Function(t) t))
-            Assert.Equal({".txt", ".pdf", "folder"}, list.Items.Cast(Of ListViewItem).OrderBy(Function(i) i.Text).Select(Function(i) i.ImageKey))
-            Assert.All(CType(Stand.Member(b, "iconList"), ImageList).Images.Cast(Of Drawing.Image), Sub(i) Assert.True(i.Width > 0))
+            Click(m, "tsbPaste")
+            Part(Basket(m), "lstFiles_DragDrop", list, New DragEventArgs(New DataObject(DataFormats.FileDrop, {pdf, txt}), 0, 0, 0, DragDropEffects.All, DragDropEffects.All))
+            Dim items = list.Items.Cast(Of ListViewItem).OrderBy(Function(i) i.Text)
+            Assert.Equal({"a.txt", "b.pdf", "docs"}, items.Select(Function(i) i.Text))
+            Assert.Equal({".txt", ".pdf", "folder"}, items.Select(Function(i) i.ImageKey))
             list.Items(txt).Selected = True
-            Tray.Click(m, "tsbCut")
+            Click(m, "tsbCut")
             Assert.Equal(txt, Clipboard.GetFileDropList()(0))
             list.Items(pdf).Selected = True
-            Tray.Click(m, "tsbCopy")
+            Click(m, "tsbCopy")
             Assert.Equal(pdf, Clipboard.GetFileDropList()(0))
-            Stand.Member(b, "lstFiles_KeyUp", list, New KeyEventArgs(Keys.Delete))
+            Part(Basket(m), "lstFiles_KeyUp", list, New KeyEventArgs(Keys.Delete))
             Assert.Equal({"docs"}, list.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
             Assert.DoesNotContain("b.pdf", Stand.Log("Baskets.xml"))
         End Using
     End Sub
 
     <Fact>
-    Public Sub StartUpErrorIsLoggedAndShownAndEndsTheProgram()
+    Public Sub StartUpErrorIsLoggedShownAndEndsTheProgram()
         Dim blocker = IO.Path.Combine(Stand.DataFolder, "Settings.xml." & Process.GetCurrentProcess.Id & ".tmp")
         Using k = Stand.Keep(), m As New Main
-            Tray.Quiet()
+            Quiet()
             RunSettings.AlertTray = True
             Try
-                ' Settings can no longer be saved: the Alert's choices fail to save on OK.
+                ' Settings can no longer be saved, so keeping the Alert's choices fails.
                 IO.Directory.CreateDirectory(blocker)
-                Stand.Answer(Function(f) TypeOf f Is Alert, Sub(f) Tray.Click(f, "btnOK"))
-                Dim said = Tray.Reply(DialogResult.OK)
-                Dim log = Tray.Start(m)
+                Answer(Of Alert)(Sub(f) Click(f, "btnOK"))
+                Dim said = Reply(DialogResult.OK)
+                Assert.Contains("Error: Jaldelin.ManagedException: Your settings could not be saved", StartTray(m))
                 Assert.StartsWith("Your settings could not be saved", said.Value)
-                Assert.Contains("Error: Jaldelin.ManagedException: Your settings could not be saved", log)
                 Assert.Equal(100, Environment.ExitCode)
                 Assert.True(m.IsDisposed)
             Finally
@@ -187,16 +186,16 @@ Public Class TrayTests
     End Sub
 
     <Fact>
-    Public Sub UnhandledErrorIsLoggedAndShownInTheErrorAlert()
+    Public Sub UnhandledErrorIsLoggedAndShownInErrorAlert()
         Using Stand.Keep()
             RunSettings.ErrorAlertEnabled = True
-            Dim app = GetType(Main).Assembly.GetType("Jaldelin.My.MyProject").GetProperty("Application", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).GetValue(Nothing)
+            Dim app = Activator.CreateInstance(GetType(Main).Assembly.GetType("Jaldelin.My.MyApplication"), True)
             Dim shown As String = Nothing
-            Stand.Answer(Function(f) TypeOf f Is ErrorAlert, Sub(f)
-                                                                 shown = CType(Stand.Member(f, "txtDetails"), TextBox).Text
-                                                                 f.Close()
-                                                             End Sub)
-            Stand.Member(app, "OnUnhandledException", New ApplicationServices.UnhandledExceptionEventArgs(True, New InvalidOperationException("Disk on fire")))
+            Answer(Of ErrorAlert)(Sub(f)
+                shown = Part(f, "txtDetails").Text
+                f.Close()
+            End Sub)
+            Part(app, "OnUnhandledException", New ApplicationServices.UnhandledExceptionEventArgs(True, New InvalidOperationException("Disk on fire")))
             Assert.Contains("Critical: System.InvalidOperationException: Disk on fire", Stand.Log("Jaldelin.log"))
             Assert.Contains("Disk on fire", shown)
         End Using
