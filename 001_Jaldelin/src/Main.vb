@@ -523,6 +523,8 @@ Public Class Main
                     Dim basket As AttachmentBasket = DirectCast(tp.Controls(0), AttachmentBasket)
                     basket.Name = id
                     basket.OpenBasket(xmlBasket)
+                    ' A starred basket reopened from Favourites is open again.
+                    basket.IsOpen = True
                 End If
             End If
         Else

@@ -28,6 +28,28 @@ Public Class KryptonForm
         m_loaded = True
         MyBase.OnLoad(e)
     End Sub
+
+    Private m_showing As Boolean = False
+    Private m_hiddenWhileShowing As Boolean = False
+
+    ''' <summary>
+    ''' A form hidden while it is being shown (from Load) stays hidden, as on Windows, where the
+    ''' handle that ShowInTaskbar re-creates there comes up hidden; Mono shows it all the same.
+    ''' </summary>
+    Protected Overrides Sub SetVisibleCore(ByVal value As Boolean)
+        If m_showing Then
+            If Not value Then m_hiddenWhileShowing = True
+            MyBase.SetVisibleCore(value)
+            Return
+        End If
+        m_showing = value
+        MyBase.SetVisibleCore(value)
+        m_showing = False
+        If m_hiddenWhileShowing Then
+            m_hiddenWhileShowing = False
+            MyBase.SetVisibleCore(False)
+        End If
+    End Sub
 End Class
 
 ''' <summary>

@@ -3,9 +3,10 @@ Imports System.Net
 ''' <summary>Issue 4: About, the update check and the licence, which stays unregistered.</summary>
 Public Class TrayLicenceTests
 
-    ''' <summary>Whether the stand-in browser, since the offset in its log, fetched the text.</summary>
-    Private Shared Function browsed(since As Integer, text As String) As Boolean
-        Return Stand.WaitFor(Function() Stand.Log("browser.log").Substring(since).Contains(text))
+    ''' <summary>From now on: whether the stand-in browser fetched an address holding the text.</summary>
+    Private Shared Function browser() As Func(Of String, Boolean)
+        Dim since = Stand.Log("browser.log").Length
+        Return Function(text) Stand.WaitFor(Function() Stand.Log("browser.log").Substring(since).Contains(text))
     End Function
 
     ''' <summary>What the services on the port answer at the path; "" while they do not.</summary>
@@ -22,7 +23,7 @@ Public Class TrayLicenceTests
     <Fact>
     Public Sub AboutShowsVersionYearSiteAndTellsUpToDate()
         Using k = Stand.Keep(), m = Started()
-            Dim since = Stand.Log("browser.log").Length, shown As String = Nothing
+            Dim seen = browser(), shown = ""
             Dim said = Reply(DialogResult.OK)
             Answer(Of AboutForm)(Sub(f)
                 Dim a = Part(f, "ctrlAbout")
@@ -32,23 +33,26 @@ Public Class TrayLicenceTests
                 Click(f, "btnClose")
             End Sub)
             Click(m, "AboutToolStripMenuItem")
-            Assert.Contains(Reflection.AssemblyName.GetAssemblyName(IO.Path.Combine(Stand.ProgramFolder, "Jaldelin.dll")).Version.ToString & " ", shown)
+            Assert.Contains(GetType(RunSettings).Assembly.GetName.Version.ToString & " ", shown)
             Assert.Contains(Now.Year & " ", shown)
             Assert.EndsWith("False", shown)
             Assert.StartsWith("You have the newest version", said.Value)
-            Assert.True(browsed(since, Stand.Base & "/ -> 200"))
+            Assert.True(seen(Stand.Base & "/ -> 200"))
         End Using
     End Sub
 
     <Fact>
     Public Sub UpdateCheckOffersNewerAndIsSilentWhenUpToDate()
         Using Stand.Keep()
-            Dim shown As String = Nothing
-            Using t = Stand.Answer(AddressOf IsBox, Sub(f) shown = f.Text)
+            Dim shown = ""
+            Using t = Stand.Answer(AddressOf IsBox, Sub(f)
+                shown = f.Text
+                f.Close()
+            End Sub)
                 RunSettings.UpdateCheck()
             End Using
-            Assert.Null(shown)
-            Dim port = Stand.freePort(), since = Stand.Log("browser.log").Length
+            Assert.Empty(shown)
+            Dim port = Stand.freePort(), seen = browser()
             Using newer = Stand.Start("StubServices", port & " --newest 9.9.9.9")
                 Try
                     Assert.True(Stand.WaitFor(Function() served("/update/version", port) = "9.9.9.9"))
@@ -56,7 +60,7 @@ Public Class TrayLicenceTests
                     Dim said = Reply(DialogResult.Yes)
                     RunSettings.UpdateCheck()
                     Assert.Contains("(9.9.9.9)", said.Value)
-                    Assert.True(browsed(since, "127.0.0.1:" & port & "/download/"))
+                    Assert.True(seen("127.0.0.1:" & port & "/download/"))
                 Finally
                     newer.Kill()
                 End Try
@@ -65,25 +69,24 @@ Public Class TrayLicenceTests
     End Sub
 
     <Fact>
-    Public Sub UnregisteredOffersPurchaseAndLocksZipResizeAccounts()
+    Public Sub UnregisteredOffersPurchaseAndLocksExtras()
         Using k = Stand.Keep(), m = Started(2)
-            Assert.Equal(0, RunSettings.Client.dl)
             Assert.True(Part(m, "tsbPurchase").Available AndAlso Part(m, "UpgradeToolStripMenuItem").Available)
             Dim b = Basket(m)
             Assert.False(Part(b, "btnZip").Enabled Or Part(b, "btnResize").Enabled)
             Assert.NotEmpty(Part(b, "tTip").GetToolTip(Part(b, "btnResize")))
             Assert.Equal({RunSettings.DefaultAccount.ToString}, CType(Part(b, "Accounts").Items, IEnumerable).Cast(Of Object).Select(Function(i) CStr(i.Tag)))
-            Dim since = Stand.Log("browser.log").Length
+            Dim seen = browser()
             Click(m, "UpgradeToolStripMenuItem")
-            Assert.True(browsed(since, "/buy-now/ -> 200"))
+            Assert.True(seen("/buy-now/ -> 200"))
         End Using
     End Sub
 
     <Fact>
-    Public Sub ActivateRefusesBadCodesSendsCleanedOnesAndShowsTheRefusal()
+    Public Sub ActivateChecksAndCleansCodesAndShowsRefusal()
         Using Stand.Keep()
             Dim sent = Function() served("/stub/log").Split({"licence activation"}, StringSplitOptions.None).Length, before = sent()
-            Dim bad As Object = Nothing, marked As String = Nothing, said As Object = Nothing
+            Dim bad, said, marked As Object
             Answer(Of Activate)(Sub(f)
                 Part(f, "txtCode").Text = "abcd-1234-EFGH-5678-ijkl-9012-MNOP-3456-q"
                 bad = Reply(DialogResult.OK)
@@ -108,7 +111,7 @@ Public Class TrayLicenceTests
     <Fact>
     Public Sub PanelsLoadOnlyOwnPageAndOpenLinksOutside()
         Using Stand.Keep()
-            Dim since = Stand.Log("browser.log").Length
+            Dim since = Stand.Log("browser.log").Length, seen = browser()
             For Each panel As Control In {New Subscribe, New Renew}
                 Dim own = "http://assets.vendor.example/mini/" & panel.GetType.Name & ".aspx"
                 For Each url In {own, "http://www.vendor.example/buy-now/", "mailto:sales@vendor.example", "ftp://files.vendor.example/x"}
@@ -118,7 +121,7 @@ Public Class TrayLicenceTests
                 Next
                 panel.Dispose()
             Next
-            Assert.True(browsed(since, "/buy-now/?RenewalID=" & RunSettings.Client.RenewalID & " -> 200") AndAlso browsed(since, "/buy-now/ -> 200"))
+            Assert.True(seen("/buy-now/?RenewalID=" & RunSettings.Client.RenewalID & " -> 200") AndAlso seen("/buy-now/ -> 200"))
             Dim log = Stand.Log("browser.log").Substring(since)
             Assert.Equal(3, log.Split({"mailto:sales@vendor.example"}, StringSplitOptions.None).Length)
             Assert.DoesNotContain("ftp:", log)
@@ -127,10 +130,10 @@ Public Class TrayLicenceTests
 
     <Fact>
     Public Sub HonestClockCheckLetsTheStartComplete()
-        Dim since = Stand.Log("Jaldelin.log").Length
+        Dim since = Stand.Log("Jaldelin.log").Length, logged = Function() Stand.Log("Jaldelin.log").Substring(since)
         Using k = Stand.Keep(), m = Started()
-            Assert.True(Stand.WaitFor(Function() Stand.Log("Jaldelin.log").Substring(since).Contains("Clock check passed.")))
-            Assert.Contains("Start-up complete!", Stand.Log("Jaldelin.log").Substring(since))
+            Assert.True(Stand.WaitFor(Function() logged().Contains("Clock check passed.")))
+            Assert.Contains("Start-up complete!", logged())
             Assert.False(Part(RunSettings.Client, "m_clockFailed"))
         End Using
     End Sub

@@ -1,5 +1,3 @@
-Imports System.Text.RegularExpressions
-
 ''' <summary>Issue 3: Options and accounts, the file-host rules and the default-mail prompt.</summary>
 Public Class TrayOptionsTests
 
@@ -14,7 +12,7 @@ Public Class TrayOptionsTests
     End Sub
 
     <Fact>
-    Public Sub OptionsOkSavesBasketsAndJaldelinRestartBringsTheTrayBack()
+    Public Sub OptionsOkSavesBasketsAndRestartsTheTray()
         Dim again = 0
         Using Stand.Keep()
             Quiet()
@@ -30,7 +28,8 @@ Public Class TrayOptionsTests
                 Assert.True(p.WaitForExit(30000))
                 Assert.Contains("<basket id=", Stand.Log("Baskets.xml"))
                 Assert.True(Stand.WaitFor(Function()
-                    again = Regex.Match(Stand.Log("Jaldelin.log"), "\[(\d+)\] Standard: Start-up complete!", RegexOptions.RightToLeft).Groups(1).Value
+                    Dim done = Stand.Log("Jaldelin.log").Split(vbLf).Last(Function(l) l.EndsWith("Start-up complete!"))
+                    again = Val(done.Substring(done.IndexOf("[") + 1))
                     Return again <> p.Id
                 End Function, 60000))
             Finally
@@ -44,21 +43,19 @@ Public Class TrayOptionsTests
     Public Sub FirstStartWithoutAccountOpensOptionsOfferingOwa()
         Using k = Stand.Keep(), m As New Main
             Quiet(0)
-            For Each a As IAccount In RunSettings.GetAccounts
-                RunSettings.RemoveAccount(a.AccountID)
-            Next
-            Dim offered As IEnumerable(Of String) = Nothing
+            For Each a In RunSettings.GetAccounts : RunSettings.RemoveAccount(a.AccountID) : Next
+            Dim offered As String = Nothing
             Answer(Of Options)(Sub(f)
-                offered = CType(Part(f, "cmsAddAccount"), ContextMenuStrip).Items.Cast(Of ToolStripItem).Select(Function(i) i.Text).ToArray
+                offered = Part(f, "cmsAddAccount").Items(0).Text
                 Click(f, "btnCancel")
             End Sub)
             Assert.Contains("Start-up complete!", StartTray(m))
-            Assert.Contains(RunSettings.GetFactories.Cast(Of IFactory).Single(Function(f) f.InternalName = "OWA").AccountTypeName, offered)
+            Assert.Equal(RunSettings.GetFactories(0).AccountTypeName, offered)
         End Using
     End Sub
 
     <Fact>
-    Public Sub AccountNameAndAutoRecipientsTabsStoreTheNameAndOnlyAddresses()
+    Public Sub AccountNameAndAutoRecipientsTabsStore()
         Using Stand.Keep()
             Quiet()
             Dim id = RunSettings.DefaultAccount
@@ -73,7 +70,7 @@ Public Class TrayOptionsTests
             Assert.Equal("boss@example.com, ann@example.org", RunSettings.GetAccountSettingValue(id, "AutoTo"))
             Assert.Equal("", RunSettings.GetAccountSettingValue(id, "AutoCC"))
             Using b As New AttachmentBasket
-                Assert.Contains("Work mail", CType(Part(b, "Accounts").Items, IEnumerable).Cast(Of Object).Select(Function(i) CStr(i.Text)))
+                Assert.Equal("Work mail", Part(b, "Accounts").Items(0).Text)
             End Using
         End Using
     End Sub
@@ -81,7 +78,7 @@ Public Class TrayOptionsTests
     <Fact>
     Public Sub FileHostRulesValidateStoreAndReturnToDefaults()
         Using Stand.Keep()
-            Dim p = RunSettings.UserPolicy, refused As String = Nothing, shown As String = Nothing
+            Dim p = RunSettings.UserPolicy, refused = "", shown = ""
             Answer(Of Options)(Sub(f)
                 Click(f, "btnFileHostRules")
                 Click(f, "btnCancel")

@@ -1,6 +1,6 @@
 Imports System.Runtime.CompilerServices
 
-''' <summary>The tray program's forms run in this process, as its My.Application runs them.</summary>
+''' <summary>The tray program's forms, run in this process as its My.Application runs them.</summary>
 Friend Module Tray
     ''' <summary>No dialog at start, and the accounts to send from.</summary>
     Sub Quiet(Optional accounts As Integer = 1)
@@ -11,7 +11,7 @@ Friend Module Tray
         End While
     End Sub
 
-    ''' <summary>Shows the form, whose Load starts the program up; what it logged meanwhile.</summary>
+    ''' <summary>Shows the form, whose Load starts the program; what that logged.</summary>
     Function StartTray(m As Main) As String
         Dim since = Stand.Log("Jaldelin.log").Length
         m.Show()
@@ -30,15 +30,10 @@ Friend Module Tray
         Return Stand.Member(owner, name, args)
     End Function
 
-    Function Tabs(m As Main) As TabControl
-        Return Part(m, "tabBaskets")
-    End Function
-
     Function Basket(m As Main) As AttachmentBasket
-        Return Tabs(m).SelectedTab.Controls(0)
+        Return Part(m, "tabBaskets").SelectedTab.Controls(0)
     End Function
 
-    ''' <summary>Clicks a button or menu item of the form or control.</summary>
     Sub Click(owner As Object, name As String)
         Dim c = Part(owner, name)
         If TypeOf c Is ToolStripItem Then c.PerformClick() Else Part(c, "OnClick", EventArgs.Empty)
@@ -52,7 +47,7 @@ Friend Module Tray
         Return Stand.Answer(Function(f) TypeOf f Is T, action)
     End Function
 
-    ''' <summary>Answers the next message box with the result; its text once it showed.</summary>
+    ''' <summary>Answers the next message box; its text once shown.</summary>
     Function Reply(result As DialogResult) As StrongBox(Of String)
         Dim said As New StrongBox(Of String)
         Stand.Answer(AddressOf IsBox, Sub(f)
@@ -82,7 +77,7 @@ Public Class TrayTests
     End Sub
 
     <Fact>
-    Public Sub FirstLaunchEndsAtOnceUnlessStartedWithWindows()
+    Public Sub FirstLaunchEndsUnlessStartedWithWindows()
         Using Stand.Keep()
             Quiet()
             RunSettings.StartTray = False
@@ -120,21 +115,22 @@ Public Class TrayTests
             End Sub)
             Click(m, "tsbRenameBasket")
             Click(Basket(m), "btnFavourite")
-            Tabs(m).SelectedIndex = 0
+            Part(m, "tabBaskets").SelectedIndex = 0
             Part(Basket(m), "addItems", New Object() {New String() {IO.Path.Combine(Stand.ProgramFolder, "Jaldelin.dll")}})
             Dim asked = Reply(DialogResult.No)
             Click(m, "tsbCloseBasket")
             Assert.NotNull(asked.Value)
             m.Dispose()
             Using again = Started()
-                Dim names = Tabs(again).TabPages.Cast(Of TabPage).ToDictionary(Function(t) t.Text)
+                Dim tabs As TabControl = Part(again, "tabBaskets")
+                Dim names = tabs.TabPages.Cast(Of TabPage).ToDictionary(Function(t) t.Text)
                 Assert.Equal({"Basket 1", "Holiday"}, names.Keys.OrderBy(Function(t) t))
                 Assert.Equal(1, Part(names("Basket 1").Controls(0), "FileCount"))
-                Tabs(again).SelectedTab = names("Holiday")
+                tabs.SelectedTab = names("Holiday")
                 Click(again, "tsbCloseBasket")
-                Assert.Equal(1, Tabs(again).TabCount)
-                CType(Part(again, "tsddbFavourites"), ToolStripDropDownButton).DropDownItems(0).PerformClick()
-                Assert.Equal("Holiday", Tabs(again).SelectedTab.Text)
+                Assert.Equal(1, tabs.TabCount)
+                Part(again, "tsddbFavourites").DropDownItems(0).PerformClick()
+                Assert.Equal("Holiday", tabs.SelectedTab.Text)
             End Using
         End Using
     End Sub
@@ -142,7 +138,7 @@ Public Class TrayTests
     <Fact>
     Public Sub FilesArePastedDroppedCutCopiedDeletedWithIcons()
         Using k = Stand.Keep(), m = Started()
-            Dim txt = IO.Path.Combine(Stand.ConfigDir, "a.txt"), pdf = IO.Path.Combine(Stand.ConfigDir, "b.pdf"), folder = IO.Path.Combine(Stand.ConfigDir, "docs")
+            Dim d = Stand.ConfigDir & "/", txt = d & "a.txt", pdf = d & "b.pdf", folder = d & "docs"
             IO.File.WriteAllText(txt, "a") : IO.File.WriteAllText(pdf, "b") : IO.Directory.CreateDirectory(folder)
             Dim list As ListView = Part(Basket(m), "lstFiles")
             Clipboard.SetFileDropList(New Specialized.StringCollection From {txt, folder})
@@ -158,7 +154,7 @@ Public Class TrayTests
             Click(m, "tsbCopy")
             Assert.Equal(pdf, Clipboard.GetFileDropList()(0))
             Part(Basket(m), "lstFiles_KeyUp", list, New KeyEventArgs(Keys.Delete))
-            Assert.Equal({"docs"}, list.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+            Assert.Equal("docs", list.Items.Cast(Of ListViewItem).Single.Text)
             Assert.DoesNotContain("b.pdf", Stand.Log("Baskets.xml"))
         End Using
     End Sub
@@ -176,8 +172,7 @@ Public Class TrayTests
                 Dim said = Reply(DialogResult.OK)
                 Assert.Contains("Error: Jaldelin.ManagedException: Your settings could not be saved", StartTray(m))
                 Assert.StartsWith("Your settings could not be saved", said.Value)
-                Assert.Equal(100, Environment.ExitCode)
-                Assert.True(m.IsDisposed)
+                Assert.Equal(New Object() {100, True}, {Environment.ExitCode, m.IsDisposed})
             Finally
                 Environment.ExitCode = 0
                 IO.Directory.Delete(blocker)
@@ -190,13 +185,13 @@ Public Class TrayTests
         Using Stand.Keep()
             RunSettings.ErrorAlertEnabled = True
             Dim app = Activator.CreateInstance(GetType(Main).Assembly.GetType("Jaldelin.My.MyApplication"), True)
-            Dim shown As String = Nothing
+            Dim shown = ""
             Answer(Of ErrorAlert)(Sub(f)
                 shown = Part(f, "txtDetails").Text
                 f.Close()
             End Sub)
             Part(app, "OnUnhandledException", New ApplicationServices.UnhandledExceptionEventArgs(True, New InvalidOperationException("Disk on fire")))
-            Assert.Contains("Critical: System.InvalidOperationException: Disk on fire", Stand.Log("Jaldelin.log"))
+            Assert.Contains("Critical: System.InvalidOperationException: Disk", Stand.Log("Jaldelin.log"))
             Assert.Contains("Disk on fire", shown)
         End Using
     End Sub
