@@ -534,7 +534,7 @@ Public Class AttachmentBasket
             xmlMessageConfig.LoadXml(sbMessage.ToString)
             xmlMessageConfig.Save(RandomFolder & "message.xml")
 
-            Dim psi As New Diagnostics.ProcessStartInfo(String.Format("{0}\JalraRex.exe", My.Application.Info.DirectoryPath), String.Format("/MAPI ""{0}""", RandomFolder))
+            Dim psi As New Diagnostics.ProcessStartInfo(String.Format("{0}\JalraRex.exe", My.Application.Info.DirectoryPath), String.Format("/MAPI ""{0}""", RandomFolder.TrimEnd("\"c)))
             Dim ps As Diagnostics.Process = Diagnostics.Process.Start(psi)
             ' Blocks the UI thread until the helper exits, which is why the send button is
             ' disabled and pending messages are pumped first.
