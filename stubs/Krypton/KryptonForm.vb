@@ -29,15 +29,6 @@ Public Class KryptonForm
         MyBase.OnLoad(e)
     End Sub
 
-    ''' <summary>
-    ''' Repaints the children when the window comes back: Mono leaves them unpainted after the window
-    ''' was made anew while hidden.
-    ''' </summary>
-    Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
-        MyBase.OnVisibleChanged(e)
-        If Visible Then Invalidate(True)
-    End Sub
-
     Private m_showing As Boolean = False
     Private m_hiddenWhileShowing As Boolean = False
 
