@@ -433,8 +433,9 @@ Public Class Handler
     ''' putting their addresses in the text. False when the user cancels at the warning.
     ''' </summary>
     Private Function prepareAttachments(ByVal content As MessageContent) As Boolean
+        ' A mailto call has no working folder: one in the temporary folder is cleaned up the same way.
+        If String.IsNullOrEmpty(RunSettings.WorkingFolder) Then RunSettings.WorkingFolder = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid.ToString) & "\"
         Dim folder As String = RunSettings.WorkingFolder
-        If String.IsNullOrEmpty(folder) Then folder = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid.ToString) & "\"
         IO.Directory.CreateDirectory(folder)
 
         Dim files As New ArrayList
