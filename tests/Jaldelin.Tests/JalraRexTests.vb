@@ -80,7 +80,7 @@ Public Class JalraRexTests
     End Sub
 
     <Fact>
-    Public Sub ClosingThePickerCancels()
+    Public Sub ThePickerChoosesOrCancels()
         Using Stand.Keep()
             Account("picker@x.com")
             RunSettings.AlwaysShowAccountPicker = True
@@ -91,6 +91,15 @@ Public Class JalraRexTests
             End Using
             Assert.False(IO.Directory.Exists(folder))
             Assert.Empty(Stand.Mailbox("picker@x.com"))
+            Using p = Send(Mapi(Plain))
+                ' Choose, where the picker's layout puts it: 303, 281 of its 360 x 306.
+                Dim id = Stand.Window("Choose an account")
+                Dim size = Process.Start(New ProcessStartInfo("xdotool", "getwindowgeometry --shell " & id) With {.UseShellExecute = False, .RedirectStandardOutput = True}).StandardOutput.ReadToEnd
+                Dim w = CInt(Regex.Match(size, "WIDTH=(\d+)").Groups(1).Value), h = CInt(Regex.Match(size, "HEIGHT=(\d+)").Groups(1).Value)
+                Process.Start(New ProcessStartInfo("xdotool", String.Format("mousemove --window {0} {1} {2} click 1", id, w * 303 \ 360, h * 281 \ 306)) With {.UseShellExecute = False}).WaitForExit()
+                Assert.Equal(0, Ended(p))
+            End Using
+            Assert.Equal("x@x.com", CStr(Draft("picker@x.com")("toRecipients")(0)("emailAddress")("address")))
         End Using
     End Sub
 
