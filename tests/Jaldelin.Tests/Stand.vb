@@ -203,6 +203,7 @@ Public Class Stand
         Dim until = DateTime.Now.AddMilliseconds(timeoutMs)
         Do
             If condition() Then Return True
+            Application.DoEvents()
             Thread.Sleep(100)
         Loop While DateTime.Now < until
         Return condition()

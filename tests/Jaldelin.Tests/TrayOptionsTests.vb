@@ -28,7 +28,7 @@ Public Class TrayOptionsTests
                 Assert.True(p.WaitForExit(30000))
                 Assert.Contains("<basket id=", Stand.Log("Baskets.xml"))
                 Assert.True(Stand.WaitFor(Function()
-                    Dim done = Stand.Log("Jaldelin.log").Split(vbLf).Last(Function(l) l.EndsWith("Start-up complete!"))
+                    Dim done = Stand.Log("Jaldelin.log").Split(vbLf).Last(Function(l) l.Contains("JaldelinTray.exe[") AndAlso l.EndsWith("Start-up complete!"))
                     again = Val(done.Substring(done.IndexOf("[") + 1))
                     Return again <> p.Id
                 End Function, 60000))
