@@ -7,7 +7,7 @@ cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
 dotnet build Jaldelin.slnx || exit 1
 for attempt in 1 2 3 4 5 6; do
-  timeout 600 xvfb-run -a -s "-screen 0 1280x1024x24" dotnet test Jaldelin.slnx --no-build 2>&1 | tee /tmp/jaldelin-tests.log
+  timeout 300 xvfb-run -a -s "-screen 0 1280x1024x24" dotnet test Jaldelin.slnx --no-build 2>&1 | tee /tmp/jaldelin-tests.log
   rc=${PIPESTATUS[0]}
   pkill -f testhost.net48; pkill -f "bin/StubServices.exe"; pkill -f "bin/JaldelinTray.exe"; pkill -f "bin/JalraRex.exe"
   [ "$rc" = 124 ] || grep -q "Test Run Aborted" /tmp/jaldelin-tests.log || break
