@@ -190,6 +190,13 @@ Public Class AttachmentBasket
 
         If My.Computer.Clipboard.ContainsFileDropList Then
             Dim backup As Specialized.StringCollection = My.Computer.Clipboard.GetFileDropList
+            ' Mono gives files copied in another program only as text, one file:// address a line.
+            If backup Is Nothing Then
+                backup = New Specialized.StringCollection
+                For Each line As String In My.Computer.Clipboard.GetText.Split(New Char() {ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
+                    If line.StartsWith("file://") Then backup.Add(New Uri(line).LocalPath)
+                Next
+            End If
             Dim ar As New ArrayList
             ' Converts the StringCollection into the String array addItems expects.
             ar.AddRange(backup)
@@ -534,7 +541,7 @@ Public Class AttachmentBasket
             xmlMessageConfig.LoadXml(sbMessage.ToString)
             xmlMessageConfig.Save(RandomFolder & "message.xml")
 
-            Dim psi As New Diagnostics.ProcessStartInfo(String.Format("{0}\JalraRex.exe", My.Application.Info.DirectoryPath), String.Format("/MAPI ""{0}""", RandomFolder.TrimEnd("\"c)))
+            Dim psi As New Diagnostics.ProcessStartInfo(IO.Path.Combine(My.Application.Info.DirectoryPath, "JalraRex.exe"), String.Format("/MAPI ""{0}""", RandomFolder.TrimEnd("\"c)))
             Dim ps As Diagnostics.Process = Diagnostics.Process.Start(psi)
             ' Blocks the UI thread until the helper exits, which is why the send button is
             ' disabled and pending messages are pumped first.

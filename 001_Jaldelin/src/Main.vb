@@ -35,6 +35,9 @@ Public Class Main
     End Sub
 
     Private Sub Main_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Mono's NotifyIcon(container) leaves the container out, so closing the form would not remove the
+        ' tray icon: Mono's finalizer does it at exit instead, and that can keep the process alive.
+        Me.components.Add(Me.trayIcon)
         WriteLog("Setting main window..")
         RunSettings.MainWindow = Me
 
@@ -330,6 +333,8 @@ Public Class Main
 
         Me.saveBaskets()
 
+        ' The focus leaves the page first: Mono moves it to the tab control, whose handler reads the removed page.
+        tabBaskets.Focus()
         tabBaskets.TabPages.Remove(tabBaskets.SelectedTab)
 
         ' At least one tab always remains, because the toolbar handlers read
@@ -352,8 +357,9 @@ Public Class Main
     End Sub
 
     Private Sub hideForm()
-        Me.Hide()
+        ' The taskbar change re-creates the window, so it comes first: the new window is then hidden.
         Me.ShowInTaskbar = False
+        Me.Hide()
     End Sub
 
     Private Sub showForm()
