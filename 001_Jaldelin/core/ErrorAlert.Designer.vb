@@ -21,7 +21,6 @@ Partial Class ErrorAlert
     Private Sub InitializeComponent()
         Me.lblInfo = New System.Windows.Forms.Label()
         Me.txtDetails = New System.Windows.Forms.TextBox()
-        Me.btnCopy = New System.Windows.Forms.Button()
         Me.btnClose = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         '
@@ -50,16 +49,6 @@ Partial Class ErrorAlert
         Me.txtDetails.TabIndex = 1
         Me.txtDetails.WordWrap = False
         '
-        'btnCopy
-        '
-        Me.btnCopy.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.btnCopy.Location = New System.Drawing.Point(386, 344)
-        Me.btnCopy.Name = "btnCopy"
-        Me.btnCopy.Size = New System.Drawing.Size(90, 28)
-        Me.btnCopy.TabIndex = 2
-        Me.btnCopy.Text = "C&opy"
-        Me.btnCopy.UseVisualStyleBackColor = True
-        '
         'btnClose
         '
         Me.btnClose.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
@@ -67,7 +56,7 @@ Partial Class ErrorAlert
         Me.btnClose.Location = New System.Drawing.Point(482, 344)
         Me.btnClose.Name = "btnClose"
         Me.btnClose.Size = New System.Drawing.Size(90, 28)
-        Me.btnClose.TabIndex = 3
+        Me.btnClose.TabIndex = 2
         Me.btnClose.Text = "&Close"
         Me.btnClose.UseVisualStyleBackColor = True
         '
@@ -80,7 +69,6 @@ Partial Class ErrorAlert
         Me.ClientSize = New System.Drawing.Size(584, 384)
         Me.Controls.Add(Me.lblInfo)
         Me.Controls.Add(Me.txtDetails)
-        Me.Controls.Add(Me.btnCopy)
         Me.Controls.Add(Me.btnClose)
         Me.MinimizeBox = False
         Me.MinimumSize = New System.Drawing.Size(400, 250)
@@ -94,6 +82,5 @@ Partial Class ErrorAlert
     End Sub
     Friend WithEvents lblInfo As System.Windows.Forms.Label
     Friend WithEvents txtDetails As System.Windows.Forms.TextBox
-    Friend WithEvents btnCopy As System.Windows.Forms.Button
     Friend WithEvents btnClose As System.Windows.Forms.Button
 End Class

@@ -62,12 +62,10 @@ Partial Public NotInheritable Class RunSettings
     End Function
 
     ''' <summary>
-    ''' Sets .NET's useUnsafeHeaderParsing (for old proxies) when the setting
-    ''' "AllowUnsafeHeaderParsing" is True. Never fails.
+    ''' Sets .NET's useUnsafeHeaderParsing (for old proxies). Never fails.
     ''' </summary>
     Public Shared Sub SetAllowUnsafeHeaderParsing20()
         Try
-            If Not getBoolean("AllowUnsafeHeaderParsing", False) Then Return
             WriteLog("Entering RunSettings.SetAllowUnsafeHeaderParsing20..")
             Dim t As Type = GetType(System.Net.Configuration.SettingsSection).Assembly.GetType("System.Net.Configuration.SettingsSectionInternal")
             If t Is Nothing Then Return

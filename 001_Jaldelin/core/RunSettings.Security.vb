@@ -88,36 +88,6 @@ Partial Public NotInheritable Class RunSettings
     End Sub
 
     ''' <summary>
-    ''' Sets a new password (and level) keeping the secrets: each stored value that opens with the
-    ''' current key is encrypted again with the new one. The current key must be available.
-    ''' </summary>
-    Public Shared Sub ChangeSecurityPassword(ByVal password As String, ByVal level As Integer)
-        WriteLog("Entering RunSettings.ChangeSecurityPassword..")
-        SyncLock m_cryptoLock
-            Dim oldKey() As Byte = currentKey()
-            Dim nonce() As Byte = newNonce()
-            Dim key() As Byte = deriveKey(password, nonce)
-            SyncLock m_lock
-                Dim doc As XmlDocument = settingsDocument()
-                For Each el As XmlElement In doc.SelectNodes("//setting")
-                    If String.IsNullOrEmpty(el.InnerText) Then Continue For
-                    Dim plain As String = decryptWith(oldKey, el.InnerText)
-                    If plain IsNot Nothing Then el.InnerText = encryptWith(key, plain)
-                Next
-                For Each pending As XmlElement In m_pending.Values
-                    For Each el As XmlElement In pending.SelectNodes("setting")
-                        Dim plain As String = decryptWith(oldKey, el.InnerText)
-                        If plain IsNot Nothing Then el.InnerText = encryptWith(key, plain)
-                    Next
-                Next
-                storeSecurity(doc, nonce, key, level)
-                saveSettings()
-            End SyncLock
-            m_key = key
-        End SyncLock
-    End Sub
-
-    ''' <summary>
     ''' Encrypts with the secrets key: AES, then an HMAC, as Base64 text.
     ''' </summary>
     Public Shared Function Encrypt(ByVal plain As String) As String

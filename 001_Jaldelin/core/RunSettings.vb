@@ -83,28 +83,7 @@ Partial Public NotInheritable Class RunSettings
         If m_doc IsNot Nothing AndAlso stamp = m_stamp AndAlso length = m_length Then Return m_doc
 
         Dim doc As New XmlDocument
-        If length >= 0 Then
-            ' Another process may be writing the file at this moment: try a few times.
-            Dim loaded As Boolean = False
-            For attempt As Integer = 1 To 5
-                Try
-                    doc.Load(p)
-                    loaded = True
-                    Exit For
-                Catch ex As Exception
-                    Threading.Thread.Sleep(50)
-                End Try
-            Next
-            If Not loaded Then
-                If m_doc IsNot Nothing Then Return m_doc
-                ' Unreadable: keep a copy and start again with no settings.
-                Try
-                    File.Copy(p, p & ".bad", True)
-                Catch ex As Exception
-                End Try
-                doc = New XmlDocument
-            End If
-        End If
+        If length >= 0 Then doc.Load(p)
 
         If doc.DocumentElement Is Nothing Then
             doc.LoadXml("<settings></settings>")
@@ -117,27 +96,17 @@ Partial Public NotInheritable Class RunSettings
     End Function
 
     ''' <summary>
-    ''' Writes the document to a new file and puts it in place of the old one. Call with m_lock held.
+    ''' Writes the document to the file. Call with m_lock held.
     ''' </summary>
     Private Shared Sub saveSettings()
         Dim p As String = settingsPath
-        Dim tmp As String = p & "." & Process.GetCurrentProcess.Id & ".tmp"
         Try
             Directory.CreateDirectory(DataFolder)
-            m_doc.Save(tmp)
-            If File.Exists(p) Then
-                File.Replace(tmp, p, Nothing)
-            Else
-                File.Move(tmp, p)
-            End If
+            m_doc.Save(p)
             Dim fi As New FileInfo(p)
             m_stamp = fi.LastWriteTimeUtc
             m_length = fi.Length
         Catch ex As Exception
-            Try
-                If File.Exists(tmp) Then File.Delete(tmp)
-            Catch
-            End Try
             Throw New ManagedException("Your settings could not be saved: " & ex.Message, ex)
         End Try
     End Sub
@@ -216,14 +185,8 @@ Partial Public NotInheritable Class RunSettings
     Friend Shared Function getInteger(ByVal key As String, ByVal defaultValue As Integer) As Integer
         Dim v As Object = GetSettingValue(key, Nothing)
         If v Is Nothing Then Return defaultValue
-        Dim d As Decimal
-        If Decimal.TryParse(CStr(v).Trim, NumberStyles.Number, CultureInfo.InvariantCulture, d) OrElse
-           Decimal.TryParse(CStr(v).Trim, NumberStyles.Number, CultureInfo.CurrentCulture, d) Then
-            Try
-                Return CInt(d)
-            Catch ex As OverflowException
-            End Try
-        End If
+        Dim i As Integer
+        If Integer.TryParse(CStr(v).Trim, NumberStyles.Integer, CultureInfo.InvariantCulture, i) Then Return i
         Return defaultValue
     End Function
 
@@ -454,9 +417,6 @@ Partial Public NotInheritable Class RunSettings
 #Region " Log "
     Private Shared ReadOnly m_logLock As New Object
     Private Shared m_lastError As String = ""
-    Private Shared ReadOnly m_recent As New Queue
-    Private Const RecentLines As Integer = 200
-    <ThreadStatic()> Private Shared m_inLog As Boolean
 
     Public Shared Sub WriteLog(ByVal msg As String)
         WriteLog(LogLevels.Standard, msg)
@@ -467,24 +427,12 @@ Partial Public NotInheritable Class RunSettings
     ''' Never throws.
     ''' </summary>
     Public Shared Sub WriteLog(ByVal level As LogLevels, ByVal msg As String)
-        If m_inLog Then Return
-        m_inLog = True
         Try
             Dim line As String = String.Format(CultureInfo.InvariantCulture, "{0:yyyy-MM-dd HH:mm:ss.fff} {1}[{2}] {3}: {4}",
                                                DateTime.Now, AppDomain.CurrentDomain.FriendlyName, Process.GetCurrentProcess.Id, level, msg)
-            SyncLock m_logLock
-                m_recent.Enqueue(line)
-                While m_recent.Count > RecentLines
-                    m_recent.Dequeue()
-                End While
-                If level = LogLevels.Error OrElse level = LogLevels.Critical Then m_lastError = msg
-            End SyncLock
-
+            If level = LogLevels.Error OrElse level = LogLevels.Critical Then m_lastError = msg
             ' Settings are read outside m_logLock: the settings lock is never taken inside it.
-            Dim toFile As Boolean = level <> LogLevels.DEBUG OrElse ForceDebug
-            Dim toConsole As Boolean = ForceDebugConsole
-
-            If toFile Then
+            If level <> LogLevels.DEBUG OrElse ForceDebug Then
                 SyncLock m_logLock
                     Directory.CreateDirectory(DataFolder)
                     Using fs As New FileStream(logPath, FileMode.Append, FileAccess.Write, FileShare.ReadWrite Or FileShare.Delete)
@@ -494,11 +442,9 @@ Partial Public NotInheritable Class RunSettings
                     End Using
                 End SyncLock
             End If
-            If toConsole Then Console.WriteLine(line)
+            If ForceDebugConsole Then Console.WriteLine(line)
         Catch ex As Exception
             ' logging must never break the caller
-        Finally
-            m_inLog = False
         End Try
     End Sub
 
@@ -507,24 +453,9 @@ Partial Public NotInheritable Class RunSettings
     ''' </summary>
     Public Shared ReadOnly Property LastError() As String
         Get
-            SyncLock m_logLock
-                Return m_lastError
-            End SyncLock
+            Return m_lastError
         End Get
     End Property
-
-    ''' <summary>
-    ''' The last lines this process logged, DEBUG ones included.
-    ''' </summary>
-    Friend Shared Function RecentLog() As String
-        SyncLock m_logLock
-            Dim sb As New StringBuilder
-            For Each line As String In m_recent
-                sb.AppendLine(line)
-            Next
-            Return sb.ToString
-        End SyncLock
-    End Function
 #End Region
 
 #Region " Environment "

@@ -1,12 +1,10 @@
 ''' <summary>
-''' Sets the security password. Initialise starts again with a new key (secrets stored before are
-''' lost); Change keeps the secrets and needs the current key to be available.
+''' Sets the security password, starting again with a new key: secrets stored before are lost.
 ''' </summary>
 Public Class SetPassword
 
     Public Enum SetPasswordMode
         Initialise
-        Change
     End Enum
 
     Public Enum FormResult
@@ -21,13 +19,8 @@ Public Class SetPassword
     Public Property Result() As FormResult = FormResult.Cancel
 
     Private Sub SetPassword_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim info As String
-        If Mode = SetPasswordMode.Initialise Then
-            info = "Your security settings could not be found, so a new security password must be set. " &
-                   "Account details stored before can no longer be opened: you will need to sign in to your accounts again."
-        Else
-            info = "Choose a new security password. Your stored account details are kept."
-        End If
+        Dim info As String = "Your security settings could not be found, so a new security password must be set. " &
+                             "Account details stored before can no longer be opened: you will need to sign in to your accounts again."
         If TargetLevel = 0 Then
             info &= vbCrLf & vbCrLf & "No password is needed at this security level: click OK to continue."
             txtNew.Enabled = False
@@ -56,11 +49,7 @@ Public Class SetPassword
         End If
 
         Try
-            If Mode = SetPasswordMode.Initialise Then
-                RunSettings.ResetSecurity(pwd, TargetLevel)
-            Else
-                RunSettings.ChangeSecurityPassword(pwd, TargetLevel)
-            End If
+            RunSettings.ResetSecurity(pwd, TargetLevel)
         Catch ex As ManagedException
             RunSettings.WriteLog(RunSettings.LogLevels.Error, ex.ToString)
             MessageBox.Show(Me, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)

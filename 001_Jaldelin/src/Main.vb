@@ -35,9 +35,9 @@ Public Class Main
     End Sub
 
     Private Sub Main_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Mono's NotifyIcon(container) leaves the container out, so closing the form would not remove the
+        ' Mono's NotifyIcon(container) leaves the container out, so the form's Dispose would not remove the
         ' tray icon: Mono's finalizer does it at exit instead, and that can keep the process alive.
-        Me.components.Add(Me.trayIcon)
+        AddHandler Application.ApplicationExit, Sub() Me.trayIcon.Dispose()
         WriteLog("Setting main window..")
         RunSettings.MainWindow = Me
 

@@ -47,10 +47,13 @@ Public Class Options
     Private m_current As AccountPage = Nothing
     Private m_defaultAccount As Guid = Guid.Empty
     Private m_licence As Control = Nothing
+    ' While Options is open JalraRex refuses to run (Handler_Load checks for this mutex).
+    Private m_open As Threading.Mutex = Nothing
 
 #Region " Load "
     Private Sub Options_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         WriteLog("Entering Options_Load..")
+        m_open = New Threading.Mutex(False, "JALDELIN-OPTIONS")
         Me.tabOptions.SelectedTab = Me.tabAccounts
         Me.loadGeneral()
         Me.loadLicence()
@@ -588,6 +591,7 @@ Public Class Options
 
     Private Sub Options_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' The default instance may be shown again: the next Load starts from what is stored.
+        m_open.Close()
         Me.clearPages()
         Me.lstAccounts.Items.Clear()
         Me.imlAccounts.Images.Clear()

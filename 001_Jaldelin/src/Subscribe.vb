@@ -8,7 +8,7 @@ Public Class Subscribe
         ' Only the subscribe page loads in the control; any other link is cancelled.
         If Not e.Url.ToString.Contains("Subscribe.aspx") Then
             e.Cancel = True
-            ' Only http, https and mailto links go to Process.Start; any other scheme is simply
+            ' Only http, https and mailto links go to LaunchProcess; any other scheme is simply
             ' blocked.
             If e.Url.Scheme = Uri.UriSchemeHttp OrElse e.Url.Scheme = Uri.UriSchemeHttps OrElse e.Url.Scheme = Uri.UriSchemeMailto Then
                 LaunchProcess(e.Url.ToString)

@@ -109,6 +109,7 @@ Public Class Handler
                         pwd.ShowDialog()
 
                         If pwd.Result = Password.FormResult.Cancel Then
+                            Environment.ExitCode = 100 'cancel send
                             Application.Exit()
                             Return
                         Else
@@ -124,6 +125,7 @@ Public Class Handler
                         setpwd.ShowDialog()
 
                         If setpwd.Result = SetPassword.FormResult.Cancel Then
+                            Environment.ExitCode = 100 'cancel send
                             Application.Exit()
                             Return
                         Else
@@ -487,8 +489,9 @@ Public Class Handler
     End Function
 
     ''' <summary>
-    ''' The files that break the policy: a banned type or too large alone; all of them when together
-    ''' they are too many or too large.
+    ''' The files that break the policy: a banned type (also inside an archive of a type looked into),
+    ''' an encrypted zip where none is allowed, or too large alone; all of them when together they are
+    ''' too many or too large.
     ''' </summary>
     Private Shared Function breaksPolicy(ByVal files As ArrayList, ByVal policy As IFilePolicy) As ArrayList
         Dim broken As New ArrayList
@@ -497,7 +500,12 @@ Public Class Handler
         For Each path As String In files
             Dim size As Long = New IO.FileInfo(path).Length
             total += size
-            If (policy.CheckFileTypes AndAlso banned.Contains(IO.Path.GetExtension(path).ToLower)) OrElse
+            Dim ext As String = IO.Path.GetExtension(path).ToLower
+            Dim encrypted As Boolean = False
+            Dim inside As ArrayList = If(ext = ".zip", zipEntries(path, encrypted), New ArrayList)
+            If Not policy.ExplorableArchiveTypes.Contains(ext) Then inside.Clear()
+            If (policy.CheckFileTypes AndAlso (banned.Contains(ext) OrElse inside.Cast(Of String).Any(Function(n) banned.Contains(IO.Path.GetExtension(n).ToLower)))) OrElse
+               (encrypted AndAlso Not policy.AllowEncryptedZip) OrElse
                (policy.CheckIndividualSize AndAlso size > policy.IndividualSize * 1048576L) Then
                 broken.Add(path)
             End If
@@ -507,6 +515,29 @@ Public Class Handler
             Return New ArrayList(files)
         End If
         Return broken
+    End Function
+
+    ''' <summary>
+    ''' The names of a zip's entries, read from its central directory; encrypted is set when an entry
+    ''' is encrypted (bit 0 of its flags).
+    ''' </summary>
+    Private Shared Function zipEntries(ByVal path As String, ByRef encrypted As Boolean) As ArrayList
+        Dim names As New ArrayList
+        Dim data() As Byte = IO.File.ReadAllBytes(path)
+        ' The end of central directory record, found by its signature from the end.
+        Dim i As Integer = data.Length - 22
+        While i >= 0 AndAlso BitConverter.ToUInt32(data, i) <> &H6054B50UI
+            i -= 1
+        End While
+        If i < 0 Then Return names
+        Dim p As Integer = CInt(BitConverter.ToUInt32(data, i + 16))
+        For n As Integer = 1 To BitConverter.ToUInt16(data, i + 10)
+            If (BitConverter.ToUInt16(data, p + 8) And 1) <> 0 Then encrypted = True
+            Dim nameLength As Integer = BitConverter.ToUInt16(data, p + 28)
+            names.Add(Encoding.UTF8.GetString(data, p + 46, nameLength))
+            p += 46 + nameLength + BitConverter.ToUInt16(data, p + 30) + BitConverter.ToUInt16(data, p + 32)
+        Next
+        Return names
     End Function
 
     ''' <summary>

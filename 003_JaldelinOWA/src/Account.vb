@@ -239,7 +239,8 @@ Public Class Account
         client.Scopes.Add("offline_access")
         Try
             client.ProcessRefreshToken(credentials.Password)
-        Catch ex As WebException
+        Catch ex As WebException When ex.Response IsNot Nothing
+            ' The sign-in service refused the token; no answer at all is left to the caller as it is.
             RunSettings.WriteLog(RunSettings.LogLevels.Error, ex.ToString())
             Throw New ManagedException(My.Resources.SignInFailed, ex)
         End Try

@@ -4,8 +4,6 @@
 ''' Which palette the KryptonManager applies; Custom uses its GlobalPalette.
 ''' </summary>
 Public Enum PaletteModeManager
-    ProfessionalSystem
-    Office2007Blue
     Custom
 End Enum
 
@@ -23,11 +21,10 @@ Public Enum PaletteState
 End Enum
 
 ''' <summary>
-''' The background of a KryptonPanel; PanelClient takes the palette's client colours, the others its alternate colours.
+''' The background of a KryptonPanel.
 ''' </summary>
 Public Enum PaletteBackStyle
     PanelClient
-    PanelAlternate
     PanelRibbonTab
     GridHeaderColumnList
 End Enum
@@ -37,7 +34,6 @@ End Enum
 ''' </summary>
 <Flags()> _
 Public Enum PaletteDrawBorders
-    None = 0
     Top = 1
     Bottom = 2
     Left = 4
@@ -46,11 +42,9 @@ Public Enum PaletteDrawBorders
 End Enum
 
 ''' <summary>
-''' Where a drop button's arrow points and its menu opens.
+''' Where a drop button's menu opens: below it, or above it for Top.
 ''' </summary>
 Public Enum VisualOrientation
     Top
     Bottom
-    Left
-    Right
 End Enum

@@ -1,12 +1,11 @@
 ' Stand-in for the ComponentFactory.Krypton.Toolkit library: the push, check and drop buttons.
 
 ''' <summary>
-''' A button painted from the global palette: a gradient per state (normal, tracking, pressed,
-''' checked), the image and text of Values, and the borders of StateNormal.
+''' A button painted in a colour per state (normal, tracking, pressed, checked) with the image and
+''' text of Values and the borders of StateNormal.
 ''' </summary>
 Public Class KryptonButton
     Inherits Button
-    Implements IPaletteUser
 
     Private ReadOnly m_values As ButtonValues
     Private m_tracking As Boolean
@@ -18,7 +17,6 @@ Public Class KryptonButton
         SetStyle(ControlStyles.OptimizedDoubleBuffer Or ControlStyles.ResizeRedraw Or ControlStyles.AllPaintingInWmPaint, True)
         m_values = New ButtonValues(Me)
         AddHandler m_values.Changed, Sub(s, e) Invalidate()
-        KryptonManager.Register(Me)
     End Sub
 
     Public ReadOnly Property Values As ButtonValues
@@ -67,10 +65,6 @@ Public Class KryptonButton
         Return If(m_tracking, PaletteState.Tracking, PaletteState.Normal)
     End Function
 
-    Private Sub ApplyPalette() Implements IPaletteUser.ApplyPalette
-        Invalidate()
-    End Sub
-
     Protected Overrides Sub OnMouseEnter(ByVal e As EventArgs)
         m_tracking = True
         Invalidate()
@@ -103,19 +97,19 @@ Public Class KryptonButton
 
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
         Dim g As Graphics = e.Graphics
-        Dim pal As KryptonPalette = KryptonManager.CurrentGlobalPalette
         Dim state As PaletteState = CurrentState()
         Dim r As Rectangle = ClientRectangle
-
-        Dim back As PaletteBack = pal.ButtonBack(state)
-        If (state = PaletteState.Normal OrElse state = PaletteState.Disabled) AndAlso Not StateNormal.Back.Color1.IsEmpty Then back = StateNormal.Back
-        back.Fill(g, r)
+        Select Case state
+            Case PaletteState.Tracking, PaletteState.CheckedTracking : g.Clear(SystemColors.ControlLightLight)
+            Case PaletteState.Pressed, PaletteState.CheckedPressed, PaletteState.CheckedNormal : g.Clear(SystemColors.ControlDark)
+            Case Else : g.Clear(SystemColors.Control)
+        End Select
 
         ' Image then text, centred together in the content area.
         Dim area As Rectangle = Rectangle.Inflate(r, -3, -3)
         area.Width -= ArrowWidth
-        Dim fore As Color = If(Enabled, pal.TextColor, SystemColors.GrayText)
-        Dim img As Image = m_values.ImageFor(state)
+        Dim fore As Color = If(Enabled, SystemColors.ControlText, SystemColors.GrayText)
+        Dim img As Image = m_values.ShownImage(m_values.Image)
         Dim txt As String = Text
         Dim flags As TextFormatFlags = TextFormatFlags.VerticalCenter Or TextFormatFlags.Left Or TextFormatFlags.EndEllipsis
         Dim imgSize As Size = Size.Empty
@@ -141,7 +135,7 @@ Public Class KryptonButton
         End If
 
         PaintArrow(g, r, fore)
-        StateNormal.Border.Draw(g, r, pal.BorderColor)
+        StateNormal.Border.Draw(g, r, SystemColors.ControlDark)
         If Focused AndAlso ShowFocusCues Then ControlPaint.DrawFocusRectangle(g, Rectangle.Inflate(r, -3, -3))
     End Sub
 
@@ -187,27 +181,15 @@ Public Class KryptonCheckButton
 End Class
 
 ''' <summary>
-''' A button with a drop arrow whose click opens its KryptonContextMenu beside it, on the side
-''' DropDownOrientation names. With Splitter set only a click on the arrow opens the menu.
+''' A button with a drop arrow whose click opens its KryptonContextMenu below it (above for Top).
+''' With Splitter set only a click on the arrow opens the menu.
 ''' </summary>
 Public Class KryptonDropButton
     Inherits KryptonButton
 
-    Private m_orientation As VisualOrientation = VisualOrientation.Bottom
-
     Public Property KryptonContextMenu As KryptonContextMenu
-
     Public Property Splitter As Boolean = True
-
-    Public Property DropDownOrientation As VisualOrientation
-        Get
-            Return m_orientation
-        End Get
-        Set(ByVal value As VisualOrientation)
-            m_orientation = value
-            Invalidate()
-        End Set
-    End Property
+    Public Property DropDownOrientation As VisualOrientation = VisualOrientation.Bottom
 
     Protected Overrides ReadOnly Property ArrowWidth As Integer
         Get
@@ -219,27 +201,16 @@ Public Class KryptonDropButton
         MyBase.OnClick(e)
         Dim onArrow As Boolean = PointToClient(Control.MousePosition).X >= Width - ArrowWidth - 3
         If KryptonContextMenu IsNot Nothing AndAlso (Not Splitter OrElse onArrow) Then
-            KryptonContextMenu.Show(Me, m_orientation)
+            KryptonContextMenu.Show(Me, DropDownOrientation)
         End If
     End Sub
 
     Protected Overrides Sub PaintArrow(ByVal g As Graphics, ByVal r As Rectangle, ByVal c As Color)
         Dim cx As Integer = r.Right - 3 - ArrowWidth \ 2
         Dim cy As Integer = r.Top + r.Height \ 2
-        Dim pts As Point()
-        Select Case m_orientation
-            Case VisualOrientation.Top : pts = {New Point(cx - 4, cy + 2), New Point(cx + 4, cy + 2), New Point(cx, cy - 2)}
-            Case VisualOrientation.Left : pts = {New Point(cx + 2, cy - 4), New Point(cx + 2, cy + 4), New Point(cx - 2, cy)}
-            Case VisualOrientation.Right : pts = {New Point(cx - 2, cy - 4), New Point(cx - 2, cy + 4), New Point(cx + 2, cy)}
-            Case Else : pts = {New Point(cx - 4, cy - 2), New Point(cx + 4, cy - 2), New Point(cx, cy + 2)}
-        End Select
+        Dim d As Integer = If(DropDownOrientation = VisualOrientation.Top, -2, 2)
         Using br As New SolidBrush(c)
-            g.FillPolygon(br, pts)
+            g.FillPolygon(br, {New Point(cx - 4, cy - d), New Point(cx + 4, cy - d), New Point(cx, cy + d)})
         End Using
-        If Splitter Then
-            Using p As New Pen(KryptonManager.CurrentGlobalPalette.BorderColor)
-                g.DrawLine(p, r.Right - ArrowWidth - 5, r.Top + 4, r.Right - ArrowWidth - 5, r.Bottom - 5)
-            End Using
-        End If
     End Sub
 End Class

@@ -19,7 +19,7 @@ Public Class KryptonContextMenu
     Public Property Tag As Object
 
     ''' <summary>
-    ''' Opens the menu beside the control: above it for Top, below it for Bottom, and to the side for Left and Right.
+    ''' Opens the menu below the control, or above it for Top.
     ''' </summary>
     Friend Sub Show(ByVal caller As Control, ByVal orientation As VisualOrientation)
         Dim strip As New ContextMenuStrip
@@ -42,12 +42,11 @@ Public Class KryptonContextMenu
                                       keepOpen = False
                                   End Sub
         AddHandler strip.Closed, Sub(s, e) caller.BeginInvoke(New MethodInvoker(AddressOf strip.Dispose))
-        Select Case orientation
-            Case VisualOrientation.Top : strip.Show(caller, New Point(0, 0), ToolStripDropDownDirection.AboveRight)
-            Case VisualOrientation.Left : strip.Show(caller, New Point(0, 0), ToolStripDropDownDirection.BelowLeft)
-            Case VisualOrientation.Right : strip.Show(caller, New Point(caller.Width, 0), ToolStripDropDownDirection.BelowRight)
-            Case Else : strip.Show(caller, New Point(0, caller.Height), ToolStripDropDownDirection.BelowRight)
-        End Select
+        If orientation = VisualOrientation.Top Then
+            strip.Show(caller, New Point(0, 0), ToolStripDropDownDirection.AboveRight)
+        Else
+            strip.Show(caller, New Point(0, caller.Height), ToolStripDropDownDirection.BelowRight)
+        End If
     End Sub
 End Class
 

@@ -2,20 +2,10 @@
 Imports System.ComponentModel
 
 ''' <summary>
-''' A form whose background comes from the global palette.
+''' A form that loads once and stays hidden when hidden during Load, as on Windows.
 ''' </summary>
 Public Class KryptonForm
     Inherits Form
-    Implements IPaletteUser
-
-    Public Sub New()
-        KryptonManager.Register(Me)
-    End Sub
-
-    Private Sub ApplyPalette() Implements IPaletteUser.ApplyPalette
-        BackColor = KryptonManager.CurrentGlobalPalette.PanelClient.Color1
-        Invalidate(True)
-    End Sub
 
     Private m_loaded As Boolean = False
 
@@ -53,38 +43,13 @@ Public Class KryptonForm
 End Class
 
 ''' <summary>
-''' A panel that paints the palette's background for its PanelBackStyle.
+''' A panel; its back style is kept.
 ''' </summary>
 Public Class KryptonPanel
     Inherits Panel
-    Implements IPaletteUser, ISupportInitialize
-
-    Private m_style As PaletteBackStyle = PaletteBackStyle.PanelClient
-
-    Public Sub New()
-        SetStyle(ControlStyles.ResizeRedraw Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.AllPaintingInWmPaint, True)
-        KryptonManager.Register(Me)
-    End Sub
+    Implements ISupportInitialize
 
     Public Property PanelBackStyle As PaletteBackStyle
-        Get
-            Return m_style
-        End Get
-        Set(ByVal value As PaletteBackStyle)
-            m_style = value
-            ApplyPalette()
-        End Set
-    End Property
-
-    Private Sub ApplyPalette() Implements IPaletteUser.ApplyPalette
-        ' The plain colour is what children with an ambient back colour take.
-        BackColor = KryptonManager.CurrentGlobalPalette.PanelBack(m_style).Color1
-        Invalidate(True)
-    End Sub
-
-    Protected Overrides Sub OnPaintBackground(ByVal e As PaintEventArgs)
-        KryptonManager.CurrentGlobalPalette.PanelBack(m_style).Fill(e.Graphics, ClientRectangle)
-    End Sub
 
     Public Sub BeginInit() Implements ISupportInitialize.BeginInit
     End Sub

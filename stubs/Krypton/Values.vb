@@ -1,44 +1,16 @@
 ' Stand-in for the ComponentFactory.Krypton.Toolkit library: the value objects behind the Values and State properties.
 
 ''' <summary>
-''' A background: a vertical gradient from Color1 to Color2 (Color2 empty means a plain fill).
-''' </summary>
-Public Class PaletteBack
-    Public Property Color1 As Color = Color.Empty
-    Public Property Color2 As Color = Color.Empty
-
-    Public Sub New()
-    End Sub
-
-    Public Sub New(ByVal c1 As Color, ByVal c2 As Color)
-        Color1 = c1
-        Color2 = c2
-    End Sub
-
-    ''' <summary>
-    ''' Fills the rectangle with this background.
-    ''' </summary>
-    Friend Sub Fill(ByVal g As Graphics, ByVal r As Rectangle)
-        If r.Width <= 0 OrElse r.Height <= 0 Then Return
-        Dim c2 As Color = If(Color2.IsEmpty, Color1, Color2)
-        Using br As New Drawing2D.LinearGradientBrush(r, Color1, c2, Drawing2D.LinearGradientMode.Vertical)
-            g.FillRectangle(br, r)
-        End Using
-    End Sub
-End Class
-
-''' <summary>
-''' A border: which sides are drawn and, when set, its colour.
+''' A border: which sides are drawn.
 ''' </summary>
 Public Class PaletteBorder
     Public Property DrawBorders As PaletteDrawBorders = PaletteDrawBorders.All
-    Public Property Color1 As Color = Color.Empty
 
     ''' <summary>
     ''' Draws a one pixel line on each chosen side of the rectangle.
     ''' </summary>
     Friend Sub Draw(ByVal g As Graphics, ByVal r As Rectangle, ByVal c As Color)
-        Using p As New Pen(If(Color1.IsEmpty, c, Color1))
+        Using p As New Pen(c)
             Dim x2 As Integer = r.Right - 1
             Dim y2 As Integer = r.Bottom - 1
             If (DrawBorders And PaletteDrawBorders.Top) <> 0 Then g.DrawLine(p, r.Left, r.Top, x2, r.Top)
@@ -50,10 +22,9 @@ Public Class PaletteBorder
 End Class
 
 ''' <summary>
-''' The look of one state of a control: its background and border.
+''' The look of one state of a control: its border.
 ''' </summary>
 Public Class PaletteTriple
-    Public ReadOnly Property Back As New PaletteBack
     Public ReadOnly Property Border As New PaletteBorder
 End Class
 
@@ -85,7 +56,7 @@ Public Class LabelValues
     ''' <summary>
     ''' Kept, not shown.
     ''' </summary>
-    Public Property ExtraText As String = ""
+    Public Property ExtraText As String
 
     Public Property Image As Image
         Get
@@ -137,18 +108,10 @@ Public Class ButtonValues
     Friend Sub New(ByVal owner As Control)
         MyBase.New(owner)
     End Sub
-
-    ''' <summary>
-    ''' The image for a state: the state's own image if set, else Image.
-    ''' </summary>
-    Friend Function ImageFor(ByVal state As PaletteState) As Image
-        Dim img As Image = ImageStates.ForState(state)
-        Return ShownImage(If(img, Image))
-    End Function
 End Class
 
 ''' <summary>
-''' Images that replace a button's image in one state.
+''' Images that replace a button's image in one state; the forms set none.
 ''' </summary>
 Public Class ButtonImageStates
     Public Property ImageDisabled As Image
@@ -158,16 +121,4 @@ Public Class ButtonImageStates
     Public Property ImageCheckedNormal As Image
     Public Property ImageCheckedTracking As Image
     Public Property ImageCheckedPressed As Image
-
-    Friend Function ForState(ByVal state As PaletteState) As Image
-        Select Case state
-            Case PaletteState.Disabled : Return ImageDisabled
-            Case PaletteState.Tracking : Return ImageTracking
-            Case PaletteState.Pressed : Return ImagePressed
-            Case PaletteState.CheckedNormal : Return ImageCheckedNormal
-            Case PaletteState.CheckedTracking : Return ImageCheckedTracking
-            Case PaletteState.CheckedPressed : Return ImageCheckedPressed
-            Case Else : Return ImageNormal
-        End Select
-    End Function
 End Class

@@ -1,7 +1,7 @@
 ' Stand-in for the outside services the programs talk to, which can't be had here: the Microsoft
 ' sign-in service (login.microsoftonline.com), the mail service (Microsoft Graph and the Outlook web
-' mailbox), the vendor's services (licence, update, renew/subscribe/buy-now pages, sign-in result
-' pages, site and support pages) and the vendor's file host. One HttpListener on 127.0.0.1; routes by
+' mailbox), the vendor's services (licence, update, download, renew/subscribe/buy-now pages, sign-in
+' result pages, site and support pages) and the vendor's file host. One HttpListener on 127.0.0.1; routes by
 ' path, so every host maps here through its "Address.<host>" setting (see --configure).
 '   StubServices [port] [--newest <version>]       serve (port defaults to 8480)
 '   StubServices --configure <Settings.xml> [port]  write the Address.<host> settings and exit
@@ -189,6 +189,8 @@ Module StubServices
                 Return Json(res, 200, New JObject From {{"ok", False}, {"message", "This activation code is not valid."}})
             Case "/update/version"
                 Return Reply(res, 200, "text/plain", Newest)
+            Case "/download/"
+                Return Page(res, "Download", "<p>The newest version is " & Newest & ".</p>")
             Case "/"
                 Return Page(res, "Tray tool", "<p>The attachment basket for your mail. <a href=""http://www.vendor.example/buy-now/"">Buy now</a></p>")
             Case "/kb/242"

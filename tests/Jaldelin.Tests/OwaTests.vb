@@ -2,6 +2,7 @@ Imports Jaldelin.OWA
 
 ''' <summary>The Outlook-on-the-web plug-in as Options and JalraRex drive it.</summary>
 Public Class OwaTests
+    Inherits Kept
 
     Private Shared Function owa() As IFactory
         Return RunSettings.GetFactories().Cast(Of IFactory).First(Function(f) f.InternalName = "OWA")
@@ -59,6 +60,7 @@ Public Class OwaTests
         Dim allow(0) As Boolean
         Dim sf = page(acc, allow)
         sf.Initialise()
+        Dim since = Stand.Log("Jaldelin.log").Length
         Dim c As New Net.WebClient
         c.DownloadString(Stand.Base & "/stub/signin?answer=deny")
         Try
@@ -70,6 +72,7 @@ Public Class OwaTests
         End Try
         ' What Options' OK does, when the page allows it.
         If allow(0) Then sf.Save()
+        Assert.Contains("Sign-in returned no code: access_denied", Stand.Log("Jaldelin.log").Substring(since))
         Assert.Equal(before, kept())
     End Sub
 
@@ -125,15 +128,13 @@ Public Class OwaTests
     ''' <summary>Only the account's policy bans .bat files.</summary>
     <Fact>
     Public Sub TheAccountsFilePolicyIsWhatTheSendingChecksUse()
-        Using Stand.Keep()
-            JalraRexTests.Account("policy@x.com")
-            Dim files = {Stand.NewFile("run.bat", 100), Stand.NewFile("ok.txt", 100)}
-            RunSettings.SuppressDropIOWarning = True
-            Assert.Equal(0, JalraRexTests.Ended(JalraRexTests.Send(JalraRexTests.Mapi(JalraRexTests.Plain, files))))
-            Dim d = JalraRexTests.Draft("policy@x.com")
-            JalraRexTests.Holds(d, {files(1)})
-            Assert.Contains("/run.bat", CStr(d("body")("content")))
-        End Using
+        JalraRexTests.Account("policy@x.com")
+        Dim files = {Stand.NewFile("run.bat", 100), Stand.NewFile("ok.txt", 100)}
+        RunSettings.SuppressDropIOWarning = True
+        Assert.Equal(0, JalraRexTests.Ended(JalraRexTests.Send(JalraRexTests.Mapi(JalraRexTests.Plain, files))))
+        Dim d = JalraRexTests.Draft("policy@x.com")
+        JalraRexTests.Holds(d, {files(1)})
+        Assert.Contains("/run.bat", CStr(d("body")("content")))
     End Sub
 
 End Class

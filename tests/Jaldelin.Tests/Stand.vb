@@ -139,15 +139,23 @@ Public Class Stand
         Return obj.GetType.GetMethods(flags).First(Function(m) m.Name = name AndAlso m.GetParameters.Length = args.Length).Invoke(obj, args)
     End Function
 
+    Private Shared ReadOnly m_answers As New List(Of IDisposable)
+
     ''' <summary>
-    ''' Once a shown form matches (a modal one too: the timer ticks inside its loop), runs the
-    ''' action on it; gives up after a minute or when disposed. A message box's text: Member(form, "msgbox_text").
+    ''' Once a form of this thread shows and matches (a modal one too: the timer ticks inside its
+    ''' loop), runs the action on it; gives up after a minute, when disposed or when the test ends.
+    ''' A message box's text: Member(form, "msgbox_text").
     ''' </summary>
     Public Shared Function Answer(ByVal match As Func(Of Form, Boolean), ByVal action As Action(Of Form)) As IDisposable
         Dim t As New Windows.Forms.Timer With {.Interval = 150}
         Dim until = DateTime.Now.AddMinutes(1)
         AddHandler t.Tick, Sub()
-                               Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso match(x))
+                               Dim f As Form
+                               Try
+                                   f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso Not x.InvokeRequired AndAlso match(x))
+                               Catch ex As InvalidOperationException
+                                   Return ' the forms changed while being looked at: again at the next tick
+                               End Try
                                If f Is Nothing AndAlso DateTime.Now < until Then Return
                                t.Dispose()
                                If f Is Nothing Then Return
@@ -159,39 +167,18 @@ Public Class Stand
                                    f.Close()
                                End Try
                            End Sub
+        m_answers.Add(t)
         t.Start()
         Return t
     End Function
 
-    ''' <summary>Keeps Settings.xml and Baskets.xml as they are now and puts them back when disposed.</summary>
-    Public Shared Function Keep() As IDisposable
-        Up()
-        RunSettings.InitialiseCrypto()
-        Return New Kept
-    End Function
-
-    Private Class Kept
-        Implements IDisposable
-        Private ReadOnly m_files As New Dictionary(Of String, String)
-        Public Sub New()
-            For Each name In {"Settings.xml", "Baskets.xml"}
-                m_files(IO.Path.Combine(DataFolder, name)) = Log(name)
-            Next
-        End Sub
-        Public Sub Dispose() Implements IDisposable.Dispose
-            For Each kv In m_files
-                ' A start's own threads may be reading the file for a moment.
-                For i = 1 To 30
-                    Try
-                        If kv.Value = "" Then IO.File.Delete(kv.Key) Else IO.File.WriteAllText(kv.Key, kv.Value)
-                        Exit For
-                    Catch ex As IO.IOException When i < 30
-                        Thread.Sleep(100)
-                    End Try
-                Next
-            Next
-        End Sub
-    End Class
+    ''' <summary>Ends the answers a test left waiting.</summary>
+    Friend Shared Sub EndAnswers()
+        For Each t In m_answers
+            t.Dispose()
+        Next
+        m_answers.Clear()
+    End Sub
 
     Public Shared Function Log(ByVal name As String) As String
         Dim path = IO.Path.Combine(If(name = "browser.log", ConfigDir, DataFolder), name)
@@ -219,6 +206,19 @@ Public Class Stand
         Return path
     End Function
 
+    ''' <summary>Runs xdotool with the arguments; what it printed.</summary>
+    Public Shared Function Xdotool(ByVal args As String) As String
+        Using p = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Xdotool = p.StandardOutput.ReadToEnd
+            p.WaitForExit()
+        End Using
+    End Function
+
+    ''' <summary>Whether a window with that title is viewable on the X display now.</summary>
+    Public Shared Function Viewable(ByVal title As String) As Boolean
+        Return Xdotool("search --onlyvisible --name """ & title & """").Trim <> ""
+    End Function
+
     ''' <summary>The X window id of a child program's shown window with that title (0 if none shows within 30 s).</summary>
     Public Shared Function Window(ByVal title As String) As Long
         Using p = Process.Start(New ProcessStartInfo("timeout", "30 xdotool search --sync --onlyvisible --name """ & title & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
@@ -231,8 +231,10 @@ Public Class Stand
 
     ''' <summary>Once the window shows, types the keys (xdotool names, e.g. Return) as the user would; whether it showed.</summary>
     Public Shared Function Keys(ByVal title As String, ByVal names As String) As Boolean
-        If Window(title) = 0 Then Return False
-        Process.Start(New ProcessStartInfo("xdotool", "key " & names) With {.UseShellExecute = False}).WaitForExit()
+        Dim id = Window(title)
+        If id = 0 Then Return False
+        Thread.Sleep(500)
+        Xdotool("windowfocus " & id & " key " & names)
         Return True
     End Function
 
@@ -256,4 +258,40 @@ Public Class Stand
         XCloseDisplay(d)
         Return True
     End Function
+End Class
+
+''' <summary>
+''' What every test class inherits: each test starts on the stand, and when it ends Settings.xml,
+''' Baskets.xml and the answers it left waiting are put back as it found them.
+''' </summary>
+Public MustInherit Class Kept
+    Implements IDisposable
+    Private ReadOnly m_files As New Dictionary(Of String, String)
+    Private ReadOnly m_pointer As String
+
+    Protected Sub New()
+        Stand.Up()
+        RunSettings.InitialiseCrypto()
+        For Each name In {"Settings.xml", "Baskets.xml"}
+            m_files(IO.Path.Combine(Stand.DataFolder, name)) = Stand.Log(name)
+        Next
+        m_pointer = Stand.Xdotool("getmouselocation")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Stand.EndAnswers()
+        ' The pointer goes back: the windows under it take its moves, and the keyboard too.
+        Stand.Xdotool(Text.RegularExpressions.Regex.Replace(m_pointer, "x:(\d+) y:(\d+)[\s\S]*", "mousemove $1 $2"))
+        For Each kv In m_files
+            ' A start's own threads may be reading the file for a moment.
+            For i = 1 To 30
+                Try
+                    If kv.Value = "" Then IO.File.Delete(kv.Key) Else IO.File.WriteAllText(kv.Key, kv.Value)
+                    Exit For
+                Catch ex As IO.IOException When i < 30
+                    Thread.Sleep(100)
+                End Try
+            Next
+        Next
+    End Sub
 End Class

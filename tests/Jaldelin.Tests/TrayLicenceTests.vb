@@ -2,6 +2,7 @@ Imports System.Net
 
 ''' <summary>Issue 4: About, the update check and the licence, which stays unregistered.</summary>
 Public Class TrayLicenceTests
+    Inherits Kept
 
     ''' <summary>From now on: whether the stand-in browser fetched an address holding the text.</summary>
     Private Shared Function browser() As Func(Of String, Boolean)
@@ -22,7 +23,7 @@ Public Class TrayLicenceTests
 
     <Fact>
     Public Sub AboutShowsVersionYearSiteAndTellsUpToDate()
-        Using k = Stand.Keep(), m = Started()
+        Using m = Started()
             Dim seen = browser(), shown = ""
             Dim said = Reply(DialogResult.OK)
             Answer(Of AboutForm)(Sub(f)
@@ -43,34 +44,32 @@ Public Class TrayLicenceTests
 
     <Fact>
     Public Sub UpdateCheckOffersNewerAndIsSilentWhenUpToDate()
-        Using Stand.Keep()
-            Dim shown = ""
-            Using t = Stand.Answer(AddressOf IsBox, Sub(f)
-                shown = f.Text
-                f.Close()
-            End Sub)
+        Dim shown = ""
+        Using t = Stand.Answer(AddressOf IsBox, Sub(f)
+            shown = f.Text
+            f.Close()
+        End Sub)
+            RunSettings.UpdateCheck()
+        End Using
+        Assert.Empty(shown)
+        Dim port = Stand.freePort(), seen = browser()
+        Using newer = Stand.Start("StubServices", port & " --newest 9.9.9.9")
+            Try
+                Assert.True(Stand.WaitFor(Function() served("/update/version", port) = "9.9.9.9"))
+                RunSettings.SetSettingValue("Address.www.vendor.example", "http://127.0.0.1:" & port)
+                Dim said = Reply(DialogResult.Yes)
                 RunSettings.UpdateCheck()
-            End Using
-            Assert.Empty(shown)
-            Dim port = Stand.freePort(), seen = browser()
-            Using newer = Stand.Start("StubServices", port & " --newest 9.9.9.9")
-                Try
-                    Assert.True(Stand.WaitFor(Function() served("/update/version", port) = "9.9.9.9"))
-                    RunSettings.SetSettingValue("Address.www.vendor.example", "http://127.0.0.1:" & port)
-                    Dim said = Reply(DialogResult.Yes)
-                    RunSettings.UpdateCheck()
-                    Assert.Contains("(9.9.9.9)", said.Value)
-                    Assert.True(seen("127.0.0.1:" & port & "/download/"))
-                Finally
-                    newer.Kill()
-                End Try
-            End Using
+                Assert.Contains("(9.9.9.9)", said.Value)
+                Assert.True(seen("127.0.0.1:" & port & "/download/ -> 200"))
+            Finally
+                newer.Kill()
+            End Try
         End Using
     End Sub
 
     <Fact>
     Public Sub UnregisteredOffersPurchaseAndLocksExtras()
-        Using k = Stand.Keep(), m = Started(2)
+        Using m = Started(2)
             Assert.True(Part(m, "tsbPurchase").Available AndAlso Part(m, "UpgradeToolStripMenuItem").Available)
             Dim b = Basket(m)
             Assert.False(Part(b, "btnZip").Enabled Or Part(b, "btnResize").Enabled)
@@ -84,54 +83,50 @@ Public Class TrayLicenceTests
 
     <Fact>
     Public Sub ActivateChecksAndCleansCodesAndShowsRefusal()
-        Using Stand.Keep()
-            Dim sent = Function() served("/stub/log").Split({"licence activation"}, StringSplitOptions.None).Length, before = sent()
-            Dim bad, said, marked As Object
-            Answer(Of Activate)(Sub(f)
-                Part(f, "txtCode").Text = "abcd-1234-EFGH-5678-ijkl-9012-MNOP-3456-q"
-                bad = Reply(DialogResult.OK)
-                Click(f, "btnActivate")
-                marked = Part(f, "errProv").GetError(Part(f, "txtCode"))
-                Part(f, "txtCode").Text = "abcd-EFGH-1234-5678-ijkl-MNOP-9012-qrst"
-                said = Reply(DialogResult.OK)
-                Click(f, "btnActivate")
-                f.Close()
-            End Sub)
-            Using s As New Subscribe
-                Click(s, "btnEnterCode")
-            End Using
-            Assert.Equal(bad.Value, marked)
-            Assert.Equal("This activation code is not valid.", said.Value)
-            Assert.Equal(before + 1, sent())
-            Assert.Contains("code=abcdEFGH12345678ijklMNOP9012qrst ", served("/stub/log"))
-            Assert.Equal(0, RunSettings.Client.dl)
+        Dim sent = Function() served("/stub/log").Split({"licence activation"}, StringSplitOptions.None).Length, before = sent()
+        Dim bad, said, marked As Object
+        Answer(Of Activate)(Sub(f)
+            Part(f, "txtCode").Text = "abcd-1234-EFGH-5678-ijkl-9012-MNOP-3456-q"
+            bad = Reply(DialogResult.OK)
+            Click(f, "btnActivate")
+            marked = Part(f, "errProv").GetError(Part(f, "txtCode"))
+            Part(f, "txtCode").Text = "abcd-EFGH-1234-5678-ijkl-MNOP-9012-qrst"
+            said = Reply(DialogResult.OK)
+            Click(f, "btnActivate")
+            f.Close()
+        End Sub)
+        Using s As New Subscribe
+            Click(s, "btnEnterCode")
         End Using
+        Assert.Equal(bad.Value, marked)
+        Assert.Equal("This activation code is not valid.", said.Value)
+        Assert.Equal(before + 1, sent())
+        Assert.Contains("code=abcdEFGH12345678ijklMNOP9012qrst ", served("/stub/log"))
+        Assert.Equal(0, RunSettings.Client.dl)
     End Sub
 
     <Fact>
     Public Sub PanelsLoadOnlyOwnPageAndOpenLinksOutside()
-        Using Stand.Keep()
-            Dim since = Stand.Log("browser.log").Length, seen = browser()
-            For Each panel As Control In {New Subscribe, New Renew}
-                Dim own = "http://assets.vendor.example/mini/" & panel.GetType.Name & ".aspx"
-                For Each url In {own, "http://www.vendor.example/buy-now/", "mailto:sales@vendor.example", "ftp://files.vendor.example/x"}
-                    Dim e As New WebBrowserNavigatingEventArgs(New Uri(url), "")
-                    Part(panel, "wbContent_Navigating", Nothing, e)
-                    Assert.Equal(url <> own, e.Cancel)
-                Next
-                panel.Dispose()
+        Dim since = Stand.Log("browser.log").Length, seen = browser()
+        For Each panel As Control In {New Subscribe, New Renew}
+            Dim own = "http://assets.vendor.example/mini/" & panel.GetType.Name & ".aspx"
+            For Each url In {own, "http://www.vendor.example/buy-now/", "mailto:sales@vendor.example", "ftp://files.vendor.example/x"}
+                Dim e As New WebBrowserNavigatingEventArgs(New Uri(url), "")
+                Part(panel, "wbContent_Navigating", Nothing, e)
+                Assert.Equal(url <> own, e.Cancel)
             Next
-            Assert.True(seen("/buy-now/?RenewalID=" & RunSettings.Client.RenewalID & " -> 200") AndAlso seen("/buy-now/ -> 200"))
-            Dim log = Stand.Log("browser.log").Substring(since)
-            Assert.Equal(3, log.Split({"mailto:sales@vendor.example"}, StringSplitOptions.None).Length)
-            Assert.DoesNotContain("ftp:", log)
-        End Using
+            panel.Dispose()
+        Next
+        Assert.True(seen("/buy-now/?RenewalID=" & RunSettings.Client.RenewalID & " -> 200") AndAlso seen("/buy-now/ -> 200"))
+        Dim log = Stand.Log("browser.log").Substring(since)
+        Assert.Equal(3, log.Split({"mailto:sales@vendor.example"}, StringSplitOptions.None).Length)
+        Assert.DoesNotContain("ftp:", log)
     End Sub
 
     <Fact>
     Public Sub HonestClockCheckLetsTheStartComplete()
         Dim since = Stand.Log("Jaldelin.log").Length, logged = Function() Stand.Log("Jaldelin.log").Substring(since)
-        Using k = Stand.Keep(), m = Started()
+        Using m = Started()
             Assert.True(Stand.WaitFor(Function() logged().Contains("Clock check passed.")))
             Assert.Contains("Start-up complete!", logged())
             Assert.False(Part(RunSettings.Client, "m_clockFailed"))

@@ -1,5 +1,6 @@
 ''' <summary>Issue 3: Options and accounts, the file-host rules and the default-mail prompt.</summary>
 Public Class TrayOptionsTests
+    Inherits Kept
 
     Private Shared Function find(Of T As Control)(root As Control) As T
         Return root.Controls.Cast(Of Control).Select(Function(c) If(TypeOf c Is T, c, find(Of T)(c))).FirstOrDefault(Function(c) c IsNot Nothing)
@@ -14,34 +15,32 @@ Public Class TrayOptionsTests
     <Fact>
     Public Sub OptionsOkSavesBasketsAndRestartsTheTray()
         Dim again = 0
-        Using Stand.Keep()
-            Quiet()
-            IO.File.Delete(IO.Path.Combine(Stand.DataFolder, "Baskets.xml"))
-            Dim p = Stand.Start("JaldelinTray", "")
-            Try
-                Assert.True(Stand.WaitFor(Function() Stand.Log("Jaldelin.log").Contains("[" & p.Id & "] Standard: Start-up complete!")))
-                ' A second start hands /OPTIONS to the running one and ends.
-                Assert.Equal(0, Stand.Run("JaldelinTray", "/OPTIONS", 30000))
-                Using x = Process.Start("xdotool", "search --sync --onlyvisible --name ""Jaldelin Options"" windowfocus key Return")
-                    Assert.True(x.WaitForExit(30000))
-                End Using
-                Assert.True(p.WaitForExit(30000))
-                Assert.Contains("<basket id=", Stand.Log("Baskets.xml"))
-                Assert.True(Stand.WaitFor(Function()
-                    Dim done = Stand.Log("Jaldelin.log").Split(vbLf).Last(Function(l) l.Contains("JaldelinTray.exe[") AndAlso l.EndsWith("Start-up complete!"))
-                    again = Val(done.Substring(done.IndexOf("[") + 1))
-                    Return again <> p.Id
-                End Function, 60000))
-            Finally
-                If Not p.HasExited Then p.Kill()
-                If again <> 0 AndAlso again <> p.Id Then Process.GetProcessById(again).Kill()
-            End Try
-        End Using
+        Quiet()
+        IO.File.Delete(IO.Path.Combine(Stand.DataFolder, "Baskets.xml"))
+        Dim p = Stand.Start("JaldelinTray", "")
+        Try
+            Assert.True(Stand.WaitFor(Function() Stand.Log("Jaldelin.log").Contains("[" & p.Id & "] Standard: Start-up complete!")))
+            ' A second start hands /OPTIONS to the running one and ends.
+            Assert.Equal(0, Stand.Run("JaldelinTray", "/OPTIONS", 30000))
+            Using x = Process.Start("xdotool", "search --sync --onlyvisible --name ""Jaldelin Options"" windowfocus key Return")
+                Assert.True(x.WaitForExit(30000))
+            End Using
+            Assert.True(p.WaitForExit(30000))
+            Assert.Contains("<basket id=", Stand.Log("Baskets.xml"))
+            Assert.True(Stand.WaitFor(Function()
+                Dim done = Stand.Log("Jaldelin.log").Split(vbLf).Last(Function(l) l.Contains("JaldelinTray.exe[") AndAlso l.EndsWith("Start-up complete!"))
+                again = Val(done.Substring(done.IndexOf("[") + 1))
+                Return again <> p.Id
+            End Function, 60000))
+        Finally
+            If Not p.HasExited Then p.Kill()
+            If again <> 0 AndAlso again <> p.Id Then Process.GetProcessById(again).Kill()
+        End Try
     End Sub
 
     <Fact>
     Public Sub FirstStartWithoutAccountOpensOptionsOfferingOwa()
-        Using k = Stand.Keep(), m As New Main
+        Using m As New Main
             Quiet(0)
             For Each a In RunSettings.GetAccounts : RunSettings.RemoveAccount(a.AccountID) : Next
             Dim offered As String = Nothing
@@ -56,93 +55,91 @@ Public Class TrayOptionsTests
 
     <Fact>
     Public Sub AccountNameAndAutoRecipientsTabsStore()
-        Using Stand.Keep()
-            Quiet()
-            Dim id = RunSettings.DefaultAccount
-            Answer(Of Options)(Sub(f)
-                Part(find(Of AccountName)(f), "txtCustomName").Text = "Work mail"
-                Part(find(Of AutoRecipients)(f), "txtTo").Text = "Boss <boss@example.com>; ann@example.org, not an address"
-                Part(find(Of AutoRecipients)(f), "txtCC").Text = "nobody"
-                Click(f, "btnOK")
-            End Sub)
-            show(New Options)
-            Assert.Equal("Work mail", RunSettings.GetAccountSettingValue(id, "AccountName"))
-            Assert.Equal("boss@example.com, ann@example.org", RunSettings.GetAccountSettingValue(id, "AutoTo"))
-            Assert.Equal("", RunSettings.GetAccountSettingValue(id, "AutoCC"))
-            Using b As New AttachmentBasket
-                Assert.Equal("Work mail", Part(b, "Accounts").Items(0).Text)
-            End Using
+        Quiet()
+        Dim id = RunSettings.DefaultAccount
+        Answer(Of Options)(Sub(f)
+            Part(find(Of AccountName)(f), "txtCustomName").Text = "Work mail"
+            Part(find(Of AutoRecipients)(f), "txtTo").Text = "Boss <boss@example.com>; ann@example.org, not an address"
+            Part(find(Of AutoRecipients)(f), "txtCC").Text = "nobody"
+            Click(f, "btnOK")
+        End Sub)
+        show(New Options)
+        Assert.Equal("Work mail", RunSettings.GetAccountSettingValue(id, "AccountName"))
+        Assert.Equal("boss@example.com, ann@example.org", RunSettings.GetAccountSettingValue(id, "AutoTo"))
+        Assert.Equal("", RunSettings.GetAccountSettingValue(id, "AutoCC"))
+        Using b As New AttachmentBasket
+            Assert.Equal("Work mail", Part(b, "Accounts").Items(0).Text)
         End Using
     End Sub
 
     <Fact>
     Public Sub FileHostRulesValidateStoreAndReturnToDefaults()
-        Using Stand.Keep()
-            Dim p = RunSettings.UserPolicy, refused = "", shown = ""
-            Answer(Of Options)(Sub(f)
-                Click(f, "btnFileHostRules")
-                Click(f, "btnCancel")
-            End Sub)
-            Answer(Of FileHostRules)(Sub(f)
-                Part(f, "chkRFileTypes").Checked = True
-                Part(f, "chkRLookInside").Checked = True
-                Part(f, "txtRFileTypes").Text = " "
-                Click(f, "btnOK")
-                refused = Part(f, "errProv").GetError(Part(f, "txtRFileTypes"))
-                Part(f, "txtRFileTypes").Text = "exe; *.bat, .com"
-                Click(f, "btnOK")
-            End Sub)
-            show(New Options)
-            Assert.NotEmpty(refused)
-            Assert.True(p.CheckFileTypes AndAlso p.LookInsideArchives)
-            Assert.Equal({".bat", ".com"}, p.BannedFileTypes.Cast(Of String))
-            Answer(Of FileHostRules)(Sub(f)
-                Click(f, "btnDefaults")
-                shown = Part(f, "txtRFileTypes").Text & Part(f, "chkRFileTypes").Checked
-                Click(f, "btnCancel")
-            End Sub)
-            show(New FileHostRules)
-            Assert.Equal("False", shown)
-            ' Emptied rules read as their defaults.
-            Assert.Equal(New Object() {False, False, True, 10, 10, 20, 0}, {p.CheckFileTypes, p.LookInsideArchives, p.AllowEncryptedZip, p.AllSize, p.IndividualSize, p.MaxAttachments, p.BannedFileTypes.Count})
-        End Using
+        Dim p = RunSettings.UserPolicy, refused = "", shown = ""
+        Answer(Of Options)(Sub(f)
+            Click(f, "btnFileHostRules")
+            Click(f, "btnCancel")
+        End Sub)
+        Answer(Of FileHostRules)(Sub(f)
+            Part(f, "chkRFileTypes").Checked = True
+            Part(f, "chkRLookInside").Checked = True
+            Part(f, "txtRFileTypes").Text = " "
+            Click(f, "btnOK")
+            refused = Part(f, "errProv").GetError(Part(f, "txtRFileTypes"))
+            Part(f, "txtRFileTypes").Text = "exe; *.bat, .com"
+            Click(f, "btnOK")
+        End Sub)
+        show(New Options)
+        Assert.NotEmpty(refused)
+        Assert.True(p.CheckFileTypes AndAlso p.LookInsideArchives)
+        Assert.Equal({".bat", ".com"}, p.BannedFileTypes.Cast(Of String))
+        Answer(Of FileHostRules)(Sub(f)
+            Click(f, "btnDefaults")
+            shown = Part(f, "txtRFileTypes").Text & Part(f, "chkRFileTypes").Checked
+            Click(f, "btnCancel")
+        End Sub)
+        show(New FileHostRules)
+        Assert.Equal("False", shown)
+        ' Emptied rules read as their defaults.
+        Assert.Equal(New Object() {False, False, True, 10, 10, 20, 0}, {p.CheckFileTypes, p.LookInsideArchives, p.AllowEncryptedZip, p.AllSize, p.IndividualSize, p.MaxAttachments, p.BannedFileTypes.Count})
     End Sub
 
     <Fact>
     Public Sub DefaultMailPromptKeepsItsBoxOnOkAndCancel()
-        Using Stand.Keep()
-            Quiet()
-            For Each ok In {True, False}
-                RunSettings.PromptWhenNotDefault = True
-                RunSettings.DefaultPersonalMailApp = False
-                Answer(Of DefaultMailAlert)(Sub(f)
-                    Part(f, "chkPrompt").Checked = False
-                    Click(f, If(ok, "OK_Button", "Cancel_Button"))
-                End Sub)
-                Using m As New Main
-                    StartTray(m)
-                End Using
-                Assert.False(RunSettings.PromptWhenNotDefault)
-                Assert.Equal(ok, RunSettings.DefaultPersonalMailApp)
-            Next
-        End Using
+        Quiet()
+        For Each ok In {True, False}
+            RunSettings.PromptWhenNotDefault = True
+            RunSettings.DefaultPersonalMailApp = False
+            Answer(Of DefaultMailAlert)(Sub(f)
+                Part(f, "chkPrompt").Checked = False
+                Click(f, If(ok, "OK_Button", "Cancel_Button"))
+            End Sub)
+            Using m As New Main
+                StartTray(m)
+            End Using
+            Assert.False(RunSettings.PromptWhenNotDefault)
+            Assert.Equal(ok, RunSettings.DefaultPersonalMailApp)
+        Next
     End Sub
 
     <Fact>
     Public Sub OptionsSettingsChangeTheNextStart()
-        Using Stand.Keep()
-            Quiet()
-            RunSettings.AlertTray = True
-            Answer(Of Options)(Sub(f)
-                Part(f, "chkAlertTray").Checked = False
-                Part(f, "chkAlwaysUseFH").Checked = True
-                Click(f, "btnOK")
-            End Sub)
-            show(New Options)
-            Using t = Answer(Of Alert)(Sub(f) f.Close()), m As New Main
-                Assert.Contains("Not showing the tray alert", StartTray(m))
-                Assert.True(Part(Basket(m), "btnDropIO").Checked)
-            End Using
+        Quiet()
+        RunSettings.AlertTray = True
+        Dim held = False
+        Answer(Of Options)(Sub(f)
+            ' Open Options keeps JalraRex from running.
+            Threading.Mutex.OpenExisting("JALDELIN-OPTIONS").Close()
+            held = True
+            Part(f, "chkAlertTray").Checked = False
+            Part(f, "chkAlwaysUseFH").Checked = True
+            Click(f, "btnOK")
+        End Sub)
+        show(New Options)
+        Assert.True(held)
+        Assert.Throws(Of Threading.WaitHandleCannotBeOpenedException)(Function() Threading.Mutex.OpenExisting("JALDELIN-OPTIONS"))
+        Using t = Answer(Of Alert)(Sub(f) f.Close()), m As New Main
+            Assert.Contains("Not showing the tray alert", StartTray(m))
+            Assert.True(Part(Basket(m), "btnDropIO").Checked)
         End Using
     End Sub
 

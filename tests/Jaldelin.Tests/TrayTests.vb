@@ -1,4 +1,5 @@
 Imports System.Runtime.CompilerServices
+Imports System.Text.RegularExpressions
 
 ''' <summary>The tray program's forms, run in this process as its My.Application runs them.</summary>
 Friend Module Tray
@@ -47,7 +48,7 @@ Friend Module Tray
         Return Stand.Answer(Function(f) TypeOf f Is T, action)
     End Function
 
-    ''' <summary>Answers the next message box; its text once shown.</summary>
+    ''' <summary>Answers the next message box of this test; its text once shown.</summary>
     Function Reply(result As DialogResult) As StrongBox(Of String)
         Dim said As New StrongBox(Of String)
         Stand.Answer(AddressOf IsBox, Sub(f)
@@ -56,14 +57,30 @@ Friend Module Tray
         End Sub)
         Return said
     End Function
+
+    ''' <summary>Whether every window of the tray program is off the X display (given a moment to go).</summary>
+    Function Hidden() As Boolean
+        Return Stand.WaitFor(Function() Not Stand.Viewable("^Jaldelin$"), 5000)
+    End Function
+
+    ''' <summary>Clicks the X display at a point (xdotool button 1 left, 3 right).</summary>
+    Sub ClickAt(x As Integer, y As Integer, Optional button As Integer = 1)
+        Stand.Xdotool(String.Format("mousemove {0} {1} click {2}", x, y, button))
+    End Sub
+
+    ''' <summary>xdotool getwindowgeometry of the window: X, Y, WIDTH and HEIGHT.</summary>
+    Function Geometry(id As Long) As Dictionary(Of String, Integer)
+        Return Regex.Matches(Stand.Xdotool("getwindowgeometry --shell " & id), "(\w+)=(\d+)").Cast(Of Match).ToDictionary(Function(m) m.Groups(1).Value, Function(m) CInt(m.Groups(2).Value))
+    End Function
 End Module
 
 ''' <summary>Issue 2: the tray program starts, and its tray, baskets and files work.</summary>
 Public Class TrayTests
+    Inherits Kept
 
     <Fact>
     Public Sub StartKeepsAlertChoicesAndHidesToTray()
-        Using k = Stand.Keep(), m As New Main
+        Using m As New Main
             Quiet()
             RunSettings.AlertTray = True
             Answer(Of Alert)(Sub(f)
@@ -78,19 +95,18 @@ Public Class TrayTests
 
     <Fact>
     Public Sub FirstLaunchEndsUnlessStartedWithWindows()
-        Using Stand.Keep()
-            Quiet()
-            RunSettings.StartTray = False
-            Dim p = Stand.Start("JaldelinTray", "/FIRSTLAUNCH"), ended = p.WaitForExit(30000)
-            If Not ended Then p.Kill()
-            Assert.True(ended)
-            Assert.DoesNotContain("[" & p.Id & "] Standard: Setting theme", Stand.Log("Jaldelin.log"))
-        End Using
+        Quiet()
+        RunSettings.StartTray = False
+        Dim p = Stand.Start("JaldelinTray", "/FIRSTLAUNCH"), ended = p.WaitForExit(30000)
+        If Not ended Then p.Kill()
+        Assert.True(ended)
+        Assert.Contains("[" & p.Id & "] Standard: About to evaluate both DefaultMailApp", Stand.Log("Jaldelin.log"))
+        Assert.DoesNotContain("[" & p.Id & "] Standard: Setting theme", Stand.Log("Jaldelin.log"))
     End Sub
 
     <Fact>
     Public Sub TrayShowsHidesKeepsOnTopAndExitSavesBaskets()
-        Using k = Stand.Keep(), m = Started()
+        Using m = Started()
             IO.File.Delete(IO.Path.Combine(Stand.DataFolder, "Baskets.xml"))
             Part(m, "trayIcon_DoubleClick", Nothing, EventArgs.Empty)
             Assert.True(m.Visible AndAlso m.ShowInTaskbar)
@@ -107,7 +123,7 @@ Public Class TrayTests
 
     <Fact>
     Public Sub BasketsAreAddedRenamedStarredClosedAndReopened()
-        Using k = Stand.Keep(), m = Started()
+        Using m = Started()
             Click(m, "tsbNewBasket")
             Answer(Of Rename)(Sub(f)
                 CType(f, Rename).BasketName = "Holiday"
@@ -137,7 +153,7 @@ Public Class TrayTests
 
     <Fact>
     Public Sub FilesArePastedDroppedCutCopiedDeletedWithIcons()
-        Using k = Stand.Keep(), m = Started()
+        Using m = Started()
             Dim d = Stand.ConfigDir & "/", txt = d & "a.txt", pdf = d & "b.pdf", folder = d & "docs"
             IO.File.WriteAllText(txt, "a") : IO.File.WriteAllText(pdf, "b") : IO.Directory.CreateDirectory(folder)
             Dim list As ListView = Part(Basket(m), "lstFiles")
@@ -159,41 +175,97 @@ Public Class TrayTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' As a user: files copied in a file manager are pasted into the basket, and Send in the tray
+    ''' program's window makes the draft and closes the basket; the window, hidden at start, closes to
+    ''' the tray, and Exit from the tray menu ends the program.
+    ''' </summary>
+    <Fact>
+    Public Sub TheTrayProgramSendsPastedFilesAndExits()
+        Quiet(0)
+        JalraRexTests.Account("tray-send@x.com")
+        Dim files = {Stand.NewFile("photo.jpg", 300000), Stand.NewFile("my notes.txt", 10)}
+        IO.File.Delete(IO.Path.Combine(Stand.DataFolder, "Baskets.xml"))
+        ' A system tray at the bottom right of the screen: the program's icon is its only one.
+        Dim tray = Process.Start(New ProcessStartInfo("trayer", "--edge bottom --align right --widthtype pixel --width 48 --height 24") With {.UseShellExecute = False})
+        Dim p As Process = Nothing
+        Try
+            Dim screen = Windows.Forms.Screen.PrimaryScreen.Bounds, iconX = screen.Right - 12, iconY = screen.Bottom - 12
+            p = Stand.Start("JaldelinTray", "")
+            Assert.True(Stand.WaitFor(Function() Stand.Log("Jaldelin.log").Contains("[" & p.Id & "] Standard: Start-up complete!"), 30000))
+            Assert.True(Hidden())
+            ' Open and Exit: the items of the menu that opens above and left of the icon.
+            ClickAt(iconX, iconY, 3)
+            Threading.Thread.Sleep(700)
+            ClickAt(iconX - 68, iconY - 36)
+            Dim w = Geometry(Stand.Window("^Jaldelin$"))
+            Using xclip = Process.Start(New ProcessStartInfo("xclip", "-selection clipboard -t text/uri-list") With {.UseShellExecute = False, .RedirectStandardInput = True})
+                xclip.StandardInput.Write(String.Concat(files.Select(Function(f) New Uri(f).AbsoluteUri & vbCrLf)))
+                xclip.StandardInput.Close()
+                xclip.WaitForExit()
+            End Using
+            ' Paste on the toolbar, then Send at the bottom right of the basket.
+            ClickAt(w("X") + 341, w("Y") + 13)
+            Threading.Thread.Sleep(1000)
+            ClickAt(w("X") + w("WIDTH") - 45, w("Y") + w("HEIGHT") - 25)
+            Assert.True(Stand.WaitFor(Function() Stand.Log("Jaldelin.log").Contains("[" & p.Id & "] Standard: Exiting Main.closeBasket"), 60000))
+            JalraRexTests.Holds(JalraRexTests.Draft("tray-send@x.com"), files)
+            Assert.DoesNotContain("photo.jpg", Stand.Log("Baskets.xml"))
+            Assert.Empty(IO.Directory.GetDirectories(IO.Path.Combine(Stand.ConfigDir, "Mapi2Xml")))
+            Assert.True(Stand.CloseWindow("^Jaldelin$"))
+            Assert.True(Hidden())
+            ClickAt(iconX, iconY, 3)
+            Threading.Thread.Sleep(700)
+            ClickAt(iconX - 68, iconY - 14)
+            Assert.True(p.WaitForExit(15000))
+        Finally
+            If p IsNot Nothing AndAlso Not p.HasExited Then p.Kill()
+            tray.Kill()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub StartUpErrorIsLoggedShownAndEndsTheProgram()
-        Dim blocker = IO.Path.Combine(Stand.DataFolder, "Settings.xml." & Process.GetCurrentProcess.Id & ".tmp")
-        Using k = Stand.Keep(), m As New Main
+        Dim settings = IO.Path.Combine(Stand.DataFolder, "Settings.xml")
+        Using m As New Main
             Quiet()
             RunSettings.AlertTray = True
             Try
-                ' Settings can no longer be saved, so keeping the Alert's choices fails.
-                IO.Directory.CreateDirectory(blocker)
-                Answer(Of Alert)(Sub(f) Click(f, "btnOK"))
+                ' The settings can no longer be written, so keeping the Alert's choices fails.
+                Answer(Of Alert)(Sub(f)
+                    IO.File.Delete(settings)
+                    IO.Directory.CreateDirectory(settings)
+                    Click(f, "btnOK")
+                End Sub)
                 Dim said = Reply(DialogResult.OK)
                 Assert.Contains("Error: Jaldelin.ManagedException: Your settings could not be saved", StartTray(m))
                 Assert.StartsWith("Your settings could not be saved", said.Value)
                 Assert.Equal(New Object() {100, True}, {Environment.ExitCode, m.IsDisposed})
             Finally
                 Environment.ExitCode = 0
-                IO.Directory.Delete(blocker)
+                If IO.Directory.Exists(settings) Then IO.Directory.Delete(settings)
             End Try
         End Using
     End Sub
 
     <Fact>
     Public Sub UnhandledErrorIsLoggedAndShownInErrorAlert()
-        Using Stand.Keep()
-            RunSettings.ErrorAlertEnabled = True
-            Dim app = Activator.CreateInstance(GetType(Main).Assembly.GetType("Jaldelin.My.MyApplication"), True)
-            Dim shown = ""
-            Answer(Of ErrorAlert)(Sub(f)
-                shown = Part(f, "txtDetails").Text
-                f.Close()
-            End Sub)
+        RunSettings.ErrorAlertEnabled = True
+        Dim app = Activator.CreateInstance(GetType(Main).Assembly.GetType("Jaldelin.My.MyApplication"), True)
+        Dim shown = ""
+        Answer(Of ErrorAlert)(Sub(f)
+            shown = Part(f, "txtDetails").Text
+            f.Close()
+        End Sub)
+        Try
             Part(app, "OnUnhandledException", New ApplicationServices.UnhandledExceptionEventArgs(True, New InvalidOperationException("Disk on fire")))
-            Assert.Contains("Critical: System.InvalidOperationException: Disk", Stand.Log("Jaldelin.log"))
-            Assert.Contains("Disk on fire", shown)
-        End Using
+        Finally
+            ' The application's handler takes this process's unhandled errors until it is removed.
+            Dim ev = app.GetType.GetEvent("UnhandledException")
+            ev.RemoveEventHandler(app, [Delegate].CreateDelegate(ev.EventHandlerType, app, "MyApplication_UnhandledException"))
+        End Try
+        Assert.Contains("Critical: System.InvalidOperationException: Disk", Stand.Log("Jaldelin.log"))
+        Assert.Contains("Disk on fire", shown)
     End Sub
 
 End Class
