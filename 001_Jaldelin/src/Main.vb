@@ -35,8 +35,8 @@ Public Class Main
     End Sub
 
     Private Sub Main_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Mono's NotifyIcon(container) leaves the container out, so the form's Dispose would not remove the
-        ' tray icon: Mono's finalizer does it at exit instead, and that can keep the process alive.
+        ' Mono's NotifyIcon(container) stays out of the container, so closing the form leaves the tray icon
+        ' to Mono's finalizer at exit, which can keep the process alive: it goes when the program ends.
         AddHandler Application.ApplicationExit, Sub() Me.trayIcon.Dispose()
         WriteLog("Setting main window..")
         RunSettings.MainWindow = Me
