@@ -501,10 +501,13 @@ Public Class Handler
             Dim size As Long = New IO.FileInfo(path).Length
             total += size
             Dim ext As String = IO.Path.GetExtension(path).ToLower
+            Dim explore As Boolean = policy.CheckFileTypes AndAlso policy.ExplorableArchiveTypes.Contains(ext)
             Dim encrypted As Boolean = False
-            Dim inside As ArrayList = If(ext = ".zip", zipEntries(path, encrypted), New ArrayList)
-            If Not policy.ExplorableArchiveTypes.Contains(ext) Then inside.Clear()
-            If (policy.CheckFileTypes AndAlso (banned.Contains(ext) OrElse inside.Cast(Of String).Any(Function(n) banned.Contains(IO.Path.GetExtension(n).ToLower)))) OrElse
+            Dim inside As New ArrayList
+            ' A zip is read only when the policy looks inside it or refuses encrypted ones.
+            If ext = ".zip" AndAlso (explore OrElse Not policy.AllowEncryptedZip) Then inside = zipEntries(path, encrypted)
+            If (policy.CheckFileTypes AndAlso banned.Contains(ext)) OrElse
+               (explore AndAlso inside.Cast(Of String).Any(Function(n) banned.Contains(IO.Path.GetExtension(n).ToLower))) OrElse
                (encrypted AndAlso Not policy.AllowEncryptedZip) OrElse
                (policy.CheckIndividualSize AndAlso size > policy.IndividualSize * 1048576L) Then
                 broken.Add(path)

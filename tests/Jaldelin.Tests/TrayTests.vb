@@ -191,13 +191,16 @@ Public Class TrayTests
         Dim p As Process = Nothing
         Try
             Dim screen = Windows.Forms.Screen.PrimaryScreen.Bounds, iconX = screen.Right - 12, iconY = screen.Bottom - 12
+            ' Open (up) and Exit: the items of the menu that opens above and left of the icon.
+            Dim trayMenu = Sub(up As Integer)
+                               ClickAt(iconX, iconY, 3)
+                               Threading.Thread.Sleep(700)
+                               ClickAt(iconX - 68, iconY - 14 - up)
+                           End Sub
             p = Stand.Start("JaldelinTray", "")
             Assert.True(Stand.WaitFor(Function() Stand.Log("Jaldelin.log").Contains("[" & p.Id & "] Standard: Start-up complete!"), 30000))
             Assert.True(Hidden())
-            ' Open and Exit: the items of the menu that opens above and left of the icon.
-            ClickAt(iconX, iconY, 3)
-            Threading.Thread.Sleep(700)
-            ClickAt(iconX - 68, iconY - 36)
+            trayMenu(22)
             Dim w = Geometry(Stand.Window("^Jaldelin$"))
             Using xclip = Process.Start(New ProcessStartInfo("xclip", "-selection clipboard -t text/uri-list") With {.UseShellExecute = False, .RedirectStandardInput = True})
                 xclip.StandardInput.Write(String.Concat(files.Select(Function(f) New Uri(f).AbsoluteUri & vbCrLf)))
@@ -214,9 +217,7 @@ Public Class TrayTests
             Assert.Empty(IO.Directory.GetDirectories(IO.Path.Combine(Stand.ConfigDir, "Mapi2Xml")))
             Assert.True(Stand.CloseWindow("^Jaldelin$"))
             Assert.True(Hidden())
-            ClickAt(iconX, iconY, 3)
-            Threading.Thread.Sleep(700)
-            ClickAt(iconX - 68, iconY - 14)
+            trayMenu(0)
             Assert.True(p.WaitForExit(15000))
         Finally
             If p IsNot Nothing AndAlso Not p.HasExited Then p.Kill()
