@@ -363,6 +363,9 @@ Public Class Main
     End Sub
 
     Private Sub showForm()
+        ' Under Mono the window that hiding re-creates during Load (the first Show) is lost, and Show
+        ' makes no new one: it is made here.
+        If Not Me.IsHandleCreated Then Me.CreateHandle()
         Me.Show()
         Me.ShowInTaskbar = True
         ' TopMost is restored from the button because launchOptions clears it before showing the

@@ -176,9 +176,10 @@ Public Class TrayTests
     End Sub
 
     ''' <summary>
-    ''' As a user: files copied in a file manager are pasted into the basket, and Send in the tray
-    ''' program's window makes the draft and closes the basket; the window, hidden at start, closes to
-    ''' the tray, and Exit from the tray menu ends the program.
+    ''' As a user: a double-click on the tray icon opens the window, hidden at start; files copied in a
+    ''' file manager are pasted into the basket, and Send in the window makes the draft and closes the
+    ''' basket; the window closes to the tray and opens from the icon again, and Exit from the tray menu
+    ''' ends the program.
     ''' </summary>
     <Fact>
     Public Sub TheTrayProgramSendsPastedFilesAndExits()
@@ -186,42 +187,54 @@ Public Class TrayTests
         JalraRexTests.Account("tray-send@x.com")
         Dim files = {Stand.NewFile("photo.jpg", 300000), Stand.NewFile("my notes.txt", 10)}
         IO.File.Delete(IO.Path.Combine(Stand.DataFolder, "Baskets.xml"))
-        ' A system tray at the bottom right of the screen: the program's icon is its only one.
+        ' A window manager, without which Mono reports no double-click on the tray icon, and a system
+        ' tray at the bottom right of the screen: the program's icon is its only one.
+        Dim wm = Process.Start(New ProcessStartInfo("openbox") With {.UseShellExecute = False})
         Dim tray = Process.Start(New ProcessStartInfo("trayer", "--edge bottom --align right --widthtype pixel --width 48 --height 24") With {.UseShellExecute = False})
         Dim p As Process = Nothing
         Try
             Dim screen = Windows.Forms.Screen.PrimaryScreen.Bounds, iconX = screen.Right - 12, iconY = screen.Bottom - 12
-            ' Open (up) and Exit: the items of the menu that opens above and left of the icon.
-            Dim trayMenu = Sub(up As Integer)
-                               ClickAt(iconX, iconY, 3)
-                               Threading.Thread.Sleep(700)
-                               ClickAt(iconX - 68, iconY - 14 - up)
-                           End Sub
+            ' The pointer then leaves the icon, whose tooltip is a window called Jaldelin too.
+            Dim openFromIcon = Function() As Long
+                                   Stand.Xdotool(String.Format("mousemove {0} {1} click --repeat 2 --delay 150 1 mousemove 0 0", iconX, iconY))
+                                   Return Stand.Window("^Jaldelin$")
+                               End Function
+            ' Away from where the window shows: moves over it there made the window.
+            Stand.Xdotool("mousemove 0 0")
             p = Stand.Start("JaldelinTray", "")
             Assert.True(Stand.WaitFor(Function() Stand.Log("Jaldelin.log").Contains("[" & p.Id & "] Standard: Start-up complete!"), 30000))
             Assert.True(Hidden())
-            trayMenu(22)
-            Dim w = Geometry(Stand.Window("^Jaldelin$"))
+            Dim w = openFromIcon()
+            Assert.NotEqual(0L, w)
             Using xclip = Process.Start(New ProcessStartInfo("xclip", "-selection clipboard -t text/uri-list") With {.UseShellExecute = False, .RedirectStandardInput = True})
                 xclip.StandardInput.Write(String.Concat(files.Select(Function(f) New Uri(f).AbsoluteUri & vbCrLf)))
                 xclip.StandardInput.Close()
                 xclip.WaitForExit()
             End Using
-            ' Paste on the toolbar, then Send at the bottom right of the basket.
-            ClickAt(w("X") + 341, w("Y") + 13)
+            ' Paste on the toolbar, then Send at the bottom right of the basket, placed in the window
+            ' (the window manager's frame is around it).
+            Dim size = Geometry(w)
+            Stand.Xdotool(String.Format("mousemove --window {0} 341 13 click 1", w))
             Threading.Thread.Sleep(1000)
-            ClickAt(w("X") + w("WIDTH") - 45, w("Y") + w("HEIGHT") - 25)
+            Stand.Xdotool(String.Format("mousemove --window {0} {1} {2} click 1", w, size("WIDTH") - 45, size("HEIGHT") - 25))
             Assert.True(Stand.WaitFor(Function() Stand.Log("Jaldelin.log").Contains("[" & p.Id & "] Standard: Exiting Main.closeBasket"), 60000))
             JalraRexTests.Holds(JalraRexTests.Draft("tray-send@x.com"), files)
             Assert.DoesNotContain("photo.jpg", Stand.Log("Baskets.xml"))
             Assert.Empty(IO.Directory.GetDirectories(IO.Path.Combine(Stand.ConfigDir, "Mapi2Xml")))
             Assert.True(Stand.CloseWindow("^Jaldelin$"))
             Assert.True(Hidden())
-            trayMenu(0)
+            Assert.NotEqual(0L, openFromIcon())
+            Assert.True(Stand.CloseWindow("^Jaldelin$"))
+            Assert.True(Hidden())
+            ' Exit: the second item of the menu that opens above and left of the icon.
+            ClickAt(iconX, iconY, 3)
+            Threading.Thread.Sleep(700)
+            ClickAt(iconX - 68, iconY - 14)
             Assert.True(p.WaitForExit(15000))
         Finally
             If p IsNot Nothing AndAlso Not p.HasExited Then p.Kill()
             tray.Kill()
+            wm.Kill()
         End Try
     End Sub
 
