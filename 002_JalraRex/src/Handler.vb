@@ -366,7 +366,9 @@ Public Class Handler
 
         Finally
             RunSettings.CleanupWorkingFolder()
-            Application.Exit()
+            ' On the form's thread: called from this one, Mono posts the quit to this thread and closes
+            ' the form from here, which can leave the form's message loop running.
+            Me.Invoke(New MethodInvoker(AddressOf Application.Exit))
         End Try
     End Sub
 
@@ -625,8 +627,9 @@ Public Class Handler
             Environment.ExitCode = 100 'cancel send
 
         Finally
-            ' The read-mail thread always ends the application, whether it succeeded or failed.
-            Application.Exit()
+            ' The read-mail thread always ends the application, whether it succeeded or failed, on the
+            ' form's thread as doLogin does.
+            Me.Invoke(New MethodInvoker(AddressOf Application.Exit))
         End Try
     End Sub
 
