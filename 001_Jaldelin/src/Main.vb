@@ -357,9 +357,8 @@ Public Class Main
     End Sub
 
     Private Sub hideForm()
-        ' The taskbar change re-creates the window, so it comes first: the new window is then hidden.
-        Me.ShowInTaskbar = False
         Me.Hide()
+        Me.ShowInTaskbar = False
     End Sub
 
     Private Sub showForm()

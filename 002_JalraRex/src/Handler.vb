@@ -366,9 +366,9 @@ Public Class Handler
 
         Finally
             RunSettings.CleanupWorkingFolder()
-            ' On the form's thread: called from this one, Mono posts the quit to this thread and closes
-            ' the form from here, which can leave the form's message loop running.
-            Me.Invoke(New MethodInvoker(AddressOf Application.Exit))
+            ' Posted to the form's thread: from this one, Mono disposes the form without closing its
+            ' window, and the form's message loop can then wait forever.
+            Me.BeginInvoke(New MethodInvoker(AddressOf Application.Exit))
         End Try
     End Sub
 
@@ -629,7 +629,7 @@ Public Class Handler
         Finally
             ' The read-mail thread always ends the application, whether it succeeded or failed, on the
             ' form's thread as doLogin does.
-            Me.Invoke(New MethodInvoker(AddressOf Application.Exit))
+            Me.BeginInvoke(New MethodInvoker(AddressOf Application.Exit))
         End Try
     End Sub
 

@@ -19,6 +19,18 @@ Public Class KryptonForm
         MyBase.OnLoad(e)
     End Sub
 
+    ''' <summary>
+    ''' The window of a hidden form stays hidden when it is made anew (ShowInTaskbar changes), as on
+    ''' Windows; Mono makes every re-created window visible.
+    ''' </summary>
+    Protected Overrides ReadOnly Property CreateParams As CreateParams
+        Get
+            Dim cp As CreateParams = MyBase.CreateParams
+            If Not Me.Visible Then cp.Style = cp.Style And Not &H10000000 ' WS_VISIBLE
+            Return cp
+        End Get
+    End Property
+
     Private m_showing As Boolean = False
     Private m_hiddenWhileShowing As Boolean = False
 

@@ -194,9 +194,10 @@ Public Class TrayTests
         Dim p As Process = Nothing
         Try
             Dim screen = Windows.Forms.Screen.PrimaryScreen.Bounds, iconX = screen.Right - 12, iconY = screen.Bottom - 12
-            ' The pointer then leaves the icon, whose tooltip is a window called Jaldelin too.
+            ' Each click shows the window, which its taskbar change makes anew: it is looked for once they
+            ' are done. The pointer leaves the icon, whose tooltip is a window called Jaldelin too.
             Dim openFromIcon = Function() As Long
-                                   Stand.Xdotool(String.Format("mousemove {0} {1} click --repeat 2 --delay 150 1 mousemove 0 0", iconX, iconY))
+                                   Stand.Xdotool(String.Format("mousemove {0} {1} click --repeat 2 --delay 150 1 mousemove 0 0 sleep 1", iconX, iconY))
                                    Return Stand.Window("^Jaldelin$")
                                End Function
             ' Away from where the window shows: moves over it there made the window.
