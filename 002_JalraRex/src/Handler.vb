@@ -627,8 +627,8 @@ Public Class Handler
             Environment.ExitCode = 100 'cancel send
 
         Finally
-            ' The read-mail thread always ends the application, whether it succeeded or failed, on the
-            ' form's thread as doLogin does.
+            ' The read-mail thread always ends the application, whether it succeeded or failed.
+            ' Posted to the form's thread, as in doLogin.
             Me.BeginInvoke(New MethodInvoker(AddressOf Application.Exit))
         End Try
     End Sub
