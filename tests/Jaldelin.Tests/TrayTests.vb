@@ -200,7 +200,7 @@ Public Class TrayTests
                                    Stand.Xdotool(String.Format("mousemove {0} {1} click --repeat 2 --delay 150 1 mousemove 0 0 sleep 1", iconX, iconY))
                                    Return Stand.Window("^Jaldelin$")
                                End Function
-            ' Away from where the window shows: moves over it there made the window.
+            ' Away from where the window shows: a move there would make a lost window again.
             Stand.Xdotool("mousemove 0 0")
             p = Stand.Start("JaldelinTray", "")
             Assert.True(Stand.WaitFor(Function() Stand.Log("Jaldelin.log").Contains("[" & p.Id & "] Standard: Start-up complete!"), 30000))
