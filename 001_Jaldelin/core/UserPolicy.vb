@@ -104,14 +104,15 @@ Public Class UserPolicy
 
 #Region " Methods "
     ''' <summary>
-    ''' Sizes are given in bytes, as to the account types' policies, and kept in megabytes.
+    ''' Sizes are given in bytes, as to the account types' policies, and kept in whole megabytes,
+    ''' rounded down.
     ''' </summary>
     Public Sub SetAllSize(ByVal size As Integer) Implements IFilePolicy.SetAllSize
-        SetSettingValue("FileHost.AllSize", CInt(size / 1024 / 1024))
+        SetSettingValue("FileHost.AllSize", size \ 1024 \ 1024)
     End Sub
 
     Public Sub SetIndividualSize(ByVal size As Integer) Implements IFilePolicy.SetIndividualSize
-        SetSettingValue("FileHost.IndividualSize", CInt(size / 1024 / 1024))
+        SetSettingValue("FileHost.IndividualSize", size \ 1024 \ 1024)
     End Sub
 
     Public Sub SetNumberOfAttachments(ByVal num As Integer) Implements IFilePolicy.SetNumberOfAttachments

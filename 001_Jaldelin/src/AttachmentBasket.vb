@@ -23,10 +23,12 @@ Public Class AttachmentBasket
        ByVal uFlagsn As SHGFI _
        ) As Integer
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Integer
+
     Private m_open As Boolean = True
     Private m_main As Main = Nothing
 
-    <StructLayout(LayoutKind.Sequential)> _
+    <StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Auto)> _
     Private Structure SHFILEINFO
 
         Public Sub New(ByVal B As Boolean)
@@ -40,8 +42,8 @@ Public Class AttachmentBasket
         Public hIcon As IntPtr ' : icon
         Public iIcon As Integer ' : icoIndex
         Public dwAttributes As Integer ' : SFGAO_ flags
-        <MarshalAs(UnmanagedType.LPStr)> Public szDisplayName As String
-        <MarshalAs(UnmanagedType.LPStr)> Public szTypeName As String
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=260)> Public szDisplayName As String
+        <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=80)> Public szTypeName As String
     End Structure
 
     Enum IconSize As Integer
@@ -146,7 +148,10 @@ Public Class AttachmentBasket
         ' UseFileAttributes is &H110, plus SmallIcon gives &H111 and plus LargeIcon leaves &H110.
         uFlags = uFlags + IconSize
         SHGetFileInfo(Path, 256, shfi, cbFileInfo, uFlags)
-        Return Icon.FromHandle(shfi.hIcon)
+        ' The shell's icon handle is ours to destroy, so a copy of the icon is returned.
+        Dim ico As Icon = CType(Icon.FromHandle(shfi.hIcon).Clone, Icon)
+        DestroyIcon(shfi.hIcon)
+        Return ico
     End Function
 
     Private Sub cmsFile_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cmsFile.Opening
@@ -345,13 +350,12 @@ Public Class AttachmentBasket
                 If acc.AccountID.Equals(RunSettings.DefaultAccount) Then
                     krm.Checked = True
                 End If
-                ' The SortedList orders the menu by account name; a repeated name gets a random 0
-                ' to 99 suffix so the key differs.
+                ' The SortedList orders the menu by account name; a repeated name gets the
+                ' account's ID as a suffix so the key differs.
                 If Not s.ContainsKey(acc.AccountName) Then
                     s.Add(acc.AccountName, krm)
                 Else
-                    Dim r As New Random
-                    s.Add(acc.AccountName & r.Next(0, 100), krm)
+                    s.Add(acc.AccountName & acc.AccountID.ToString, krm)
                 End If
             End If
         Next
@@ -554,6 +558,7 @@ Public Class AttachmentBasket
             Else
                 btnSend.Enabled = True
             End If
+            ps.Dispose()
             m_main.TopMost = m_main.tsbOnTop.Checked
             RunSettings.MainWindow = m_main
         End If

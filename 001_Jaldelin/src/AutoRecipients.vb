@@ -33,7 +33,7 @@ Public Class AutoRecipients
 
         ' The pattern is unanchored, so addresses are pulled out of any surrounding text and
         ' duplicates are kept.
-        mc = Regex.Matches(input.Text, "[\w-\.]+@([\w-]+\.)+[\w-]{2,4}", RegexOptions.IgnoreCase)
+        mc = Regex.Matches(input.Text, "[\w-\.]+@([\w-]+\.)+[\w-]{2,}", RegexOptions.IgnoreCase)
         al = New ArrayList
         For Each m As Match In mc
             al.Add(m.Value)

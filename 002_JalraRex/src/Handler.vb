@@ -52,10 +52,8 @@ Public Class Handler
             Dim m As New Mutex(True, "JALDELIN-OPTIONS", isNew)
 
             If (isNew) Then
-                ' first instance
-                m.ReleaseMutex()
-                m.Close()
-                m = Nothing
+                ' first instance: holds the mutex until its window closes
+                AddHandler Me.FormClosed, Sub() m.Close()
             Else
                 ' already running
                 MessageBox.Show(My.Resources.CannotRun, "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -77,7 +75,7 @@ Public Class Handler
                     Dim msg As String = My.Resources.NetFrameworkMissing + vbCrLf + vbCrLf
 
                     ' if this is NOT the default account, and updates are hidden, don't offer the option to download
-                    If Not RunSettings.IsTemplateAccount(RunSettings.DefaultAccount) And RunSettings.CheckUIVisibility("UI.About.btnUpdates") Then
+                    If Not RunSettings.IsTemplateAccount(RunSettings.DefaultAccount) And Not RunSettings.CheckUIVisibility("UI.About.btnUpdates") Then
                         msg += My.Resources.NetFrameworkAdmin
 
                         MessageBox.Show(msg, My.Resources.Oops, MessageBoxButtons.OK, MessageBoxIcon.Error)

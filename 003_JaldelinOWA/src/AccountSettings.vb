@@ -128,6 +128,7 @@ Public Class AccountSettings
             lblEmail.Text = m_settings("email")
             CheckOKButton()
         End If
+        setup.Dispose()
     End Sub
 
     Private Sub configureLaunchUI()

@@ -51,6 +51,7 @@ Public Class AuthenticatorManager
                     ' ended does not report a second result.
                     If Not m_finished Then
                         Try
+                            m_finished = True
                             m_ws.StopServer()
                             m_authoriseParams.Callback(Nothing)
                         Catch ex As NullReferenceException

@@ -140,14 +140,14 @@ Public Class FilePolicy
 
 #Region "Methods"
     Public Sub SetAllSize(ByVal size As Integer) Implements IFilePolicy.SetAllSize
-        ' Bytes are converted to megabytes. The Double result is rounded to the nearest even whole
-        ' number, so 1,572,864 gives 2, 2,621,440 gives 2, and 524,288 or less gives 0.
-        m_allSize = (size / 1024 / 1024)
+        ' Bytes are converted to whole megabytes, rounded down so that no larger file passes: 1,572,864
+        ' gives 1, 2,621,440 gives 2, and less than 1,048,576 gives 0.
+        m_allSize = (size \ 1024 \ 1024)
     End Sub
 
     Public Sub SetIndividualSize(ByVal size As Integer) Implements Jaldelin.IFilePolicy.SetIndividualSize
         ' Uses the same bytes-to-megabytes rounding as SetAllSize.
-        m_individualSize = (size / 1024 / 1024)
+        m_individualSize = (size \ 1024 \ 1024)
     End Sub
 
     Public Sub SetNumberOfAttachments(ByVal num As Integer) Implements Jaldelin.IFilePolicy.SetNumberOfAttachments

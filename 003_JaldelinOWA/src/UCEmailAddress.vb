@@ -22,7 +22,7 @@ Public Class UCEmailAddress
             Return
         End If
 
-        If (Not Regex.IsMatch(txtEmailAddress.Text, "[\w-\.]+@([\w-]+\.)+[\w-]{2,4}", RegexOptions.IgnoreCase)) Then
+        If (Not Regex.IsMatch(txtEmailAddress.Text, "^[\w-\.]+@([\w-]+\.)+[\w-]{2,}$", RegexOptions.IgnoreCase)) Then
             m_errProv.SetError(sender, My.Resources.FieldMustBeCompleted)
             e.Cancel = True
         End If

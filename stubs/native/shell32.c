@@ -29,8 +29,8 @@ typedef struct {
     void *hIcon;
     int32_t iIcon;
     int32_t dwAttributes;
-    char *szDisplayName; /* marshalled as LPStr pointers by the caller; left alone */
-    char *szTypeName;
+    char szDisplayName[260]; /* MAX_PATH characters, UTF-8 under Mono */
+    char szTypeName[80];
 } SHFILEINFO;
 
 static const char *home_dir(void)
@@ -151,6 +151,8 @@ int SHGetFileInfo(const char *path, int attributes, SHFILEINFO *info, int size, 
     info->hIcon = NULL;
     info->iIcon = 0;
     info->dwAttributes = 0;
+    info->szDisplayName[0] = 0;
+    info->szTypeName[0] = 0;
     if (flags & SHGFI_ICON) {
         info->hIcon = make_icon(path, (flags & SHGFI_SMALLICON) ? 16 : 32);
         return info->hIcon != NULL;

@@ -59,13 +59,13 @@ Public Class TrayOptionsTests
         Dim id = RunSettings.DefaultAccount
         Answer(Of Options)(Sub(f)
             Part(find(Of AccountName)(f), "txtCustomName").Text = "Work mail"
-            Part(find(Of AutoRecipients)(f), "txtTo").Text = "Boss <boss@example.com>; ann@example.org, not an address"
+            Part(find(Of AutoRecipients)(f), "txtTo").Text = "Boss <boss@example.com>; ann@example.org, team@example.travel, not an address"
             Part(find(Of AutoRecipients)(f), "txtCC").Text = "nobody"
             Click(f, "btnOK")
         End Sub)
         show(New Options)
         Assert.Equal("Work mail", RunSettings.GetAccountSettingValue(id, "AccountName"))
-        Assert.Equal("boss@example.com, ann@example.org", RunSettings.GetAccountSettingValue(id, "AutoTo"))
+        Assert.Equal("boss@example.com, ann@example.org, team@example.travel", RunSettings.GetAccountSettingValue(id, "AutoTo"))
         Assert.Equal("", RunSettings.GetAccountSettingValue(id, "AutoCC"))
         Using b As New AttachmentBasket
             Assert.Equal("Work mail", Part(b, "Accounts").Items(0).Text)

@@ -32,7 +32,7 @@ Namespace My
                 ' Jaldelin.ManagedException, whose own message is shown.
                 If e.Exception.ToString.Contains("Segoe UI") Then
                     MessageBox.Show(My.Resources.ErrorOccurred, My.Resources.UnsupportedFont, MessageBoxButtons.OK, MessageBoxIcon.Error)
-                ElseIf e.Exception.GetType().ToString.Contains("System.Security.Exception") Then
+                ElseIf e.Exception.GetType().ToString.Contains("System.Security.SecurityException") Then
                     MessageBox.Show(My.Resources.ErrorOccurred, My.Resources.RegistryAccess, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 ElseIf e.Exception.GetType().ToString.Contains("Jaldelin.ManagedException") Then
                     MessageBox.Show(My.Resources.ErrorOccurred, e.Exception.Message, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -43,7 +43,7 @@ Namespace My
                     MessageBox.Show(My.Resources.ErrorOccurred, My.Resources.ErrorString, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End If
             Catch ex As Exception
-                MessageBox.Show(My.Resources.ErrorOccurred, tempmsg, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(tempmsg, My.Resources.ErrorString, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             ' Ends the message loop after any report.

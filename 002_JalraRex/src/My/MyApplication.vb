@@ -33,7 +33,7 @@ Namespace My
                 End If
             Catch ex As Exception
                 ' Shows the original error text if reporting it failed.
-                MessageBox.Show(My.Resources.ErrorOccurred, fullMessage, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(fullMessage, My.Resources.ErrorString, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             ' Runs after every branch, ignored errors included, so the main message loop always
