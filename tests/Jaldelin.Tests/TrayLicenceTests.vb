@@ -1,6 +1,6 @@
 Imports System.Net
 
-''' <summary>Issue 4: About, the update check and the licence, which stays unregistered.</summary>
+''' <summary>About, the update check and the licence, which stays unregistered.</summary>
 Public Class TrayLicenceTests
     Inherits Kept
 

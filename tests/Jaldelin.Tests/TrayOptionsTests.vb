@@ -1,4 +1,4 @@
-''' <summary>Issue 3: Options and accounts, the file-host rules and the default-mail prompt.</summary>
+''' <summary>Options and accounts, the file-host rules and the default-mail prompt.</summary>
 Public Class TrayOptionsTests
     Inherits Kept
 

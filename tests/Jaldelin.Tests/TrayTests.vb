@@ -74,7 +74,7 @@ Friend Module Tray
     End Function
 End Module
 
-''' <summary>Issue 2: the tray program starts, and its tray, baskets and files work.</summary>
+''' <summary>The tray program starts, and its tray, baskets and files work.</summary>
 Public Class TrayTests
     Inherits Kept
 
