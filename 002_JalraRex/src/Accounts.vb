@@ -20,7 +20,7 @@ Public Class Accounts
     ''' Must be set before the form loads, because configureAccounts iterates it and a Nothing list
     ''' throws there.
     ''' </summary>
-    Public Property b As ArrayList
+    Public Property AccountList As ArrayList
         Get
             Return Me.m_Accounts
         End Get
@@ -39,15 +39,14 @@ Public Class Accounts
             ' Or evaluates Client.dl() for every account. When it returns zero or less, only the
             ' default account is listed.
             If mAcc.AccountID.Equals(RunSettings.DefaultAccount) Or Client.dl() > 0 Then
-                Dim BrowserBasedIcon As Image
+                Dim accountIcon As Image = mAcc.Icon
                 Dim mItem As New ListViewItem(mAcc.AccountName)
-                BrowserBasedIcon = mAcc.Icon
-                If BrowserBasedIcon Is Nothing Then
-                    BrowserBasedIcon = My.Resources.dropioicon
+                If accountIcon Is Nothing Then
+                    accountIcon = My.Resources.dropioicon
                 End If
                 ' The same ID string keys both the icon and the item, which links them through
                 ' ImageKey.
-                icons.Images.Add(mAcc.AccountID.ToString, BrowserBasedIcon)
+                icons.Images.Add(mAcc.AccountID.ToString, accountIcon)
                 mItem.Name = mAcc.AccountID.ToString
                 mItem.ImageKey = mAcc.AccountID.ToString
                 lstAccounts.Items.Add(mItem)

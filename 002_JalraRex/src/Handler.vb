@@ -698,7 +698,7 @@ Public Class Handler
             ' and the default account is used.
             If btnAccounts.Checked Or RunSettings.AlwaysShowAccountPicker Then
                 RunSettings.WriteLog("Show picker")
-                Accounts.b = accts
+                Accounts.AccountList = accts
 
                 If Not showButtons Then
                     Accounts.HideButtons()

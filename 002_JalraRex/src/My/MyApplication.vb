@@ -25,8 +25,8 @@ Namespace My
                     MessageBox.Show(My.Resources.ErrorOccurred, My.Resources.SecurityException, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Else
                     If ErrorAlertEnabled Or ForceDebug Then
-                        Dim newFrom As New ErrorAlert
-                        newFrom.ShowDialog()
+                        Dim newForm As New ErrorAlert
+                        newForm.ShowDialog()
                     Else
                         MessageBox.Show(My.Resources.ErrorOccurred, My.Resources.ErrorString, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End If
