@@ -86,7 +86,6 @@ Public Class AuthenticatorManager
         m_results = New System.Collections.Specialized.NameValueCollection
         ' Any other IAuthenticationManagerParams type fails this cast with InvalidCastException.
         m_authoriseParams = CType(params, AuthoriseParams)
-        m_authoriseParams.Email = m_authoriseParams.Email
 
         RunSettings.WriteLog("Using OAUTH..")
 
@@ -94,9 +93,9 @@ Public Class AuthenticatorManager
         m_ws.OnFinished = AddressOf HandleFinished
         ' Run must come before the client, because its returned address becomes the OAuth callback
         ' URI.
-        Dim u = m_ws.Run()
+        Dim callbackUrl = m_ws.Run()
 
-        m_client = New OAuthClient(My.Resources.ClientId, Nothing, New OWAService(New Uri(u)))
+        m_client = New OAuthClient(My.Resources.ClientId, Nothing, New OWAService(New Uri(callbackUrl)))
         m_client.Scopes.Add("https://graph.microsoft.com/Mail.ReadWrite")
         m_client.Scopes.Add("https://graph.microsoft.com/Mail.Send")
         ' offline_access is the scope that makes the token endpoint return a refresh token.
@@ -108,7 +107,7 @@ Public Class AuthenticatorManager
     ''' <summary>
     ''' The flag is ignored. The outcome is decided by whether m_ws.Code is empty.
     ''' </summary>
-    Private Sub HandleFinished(ByVal succcess As Boolean)
+    Private Sub HandleFinished(ByVal success As Boolean)
         RunSettings.WriteLog("Entered Jaldelin.OWA.AuthenticationManager.HandleFinished")
         HandleCompleteTransaction("AUTHORIZE_TOKEN")
     End Sub
