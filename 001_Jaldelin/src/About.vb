@@ -16,9 +16,7 @@ Public Class About
     Private Sub About_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         If Not Me.DesignMode Then
-            Dim assem As System.Reflection.Assembly
-            assem = System.Reflection.Assembly.LoadFile(My.Application.Info.DirectoryPath & "\Jaldelin.dll")
-            m_version = assem.GetName.Version.ToString()
+            m_version = System.Reflection.Assembly.LoadFile(My.Application.Info.DirectoryPath & "\Jaldelin.dll").GetName.Version.ToString()
         End If
 
         ' Needs a parent; centres the panel in it, e.g. parent 500 wide and panel 300 gives Left

@@ -20,7 +20,7 @@ Public Class AttachmentBasket
        ByVal dwFileAttributes As Integer, _
        ByRef psfi As SHFILEINFO, _
        ByVal cbFileInfo As Integer, _
-       ByVal uFlagsn As SHGFI _
+       ByVal uFlags As SHGFI _
        ) As Integer
 
     Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Integer

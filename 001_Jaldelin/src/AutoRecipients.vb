@@ -27,19 +27,13 @@ Public Class AutoRecipients
     End Function
 
     Private Function parseAddresses(ByVal input As TextBox) As String
-        Dim sEmails As String = ""
-        Dim mc As MatchCollection = Nothing
-        Dim al As ArrayList = Nothing
-
         ' The pattern is unanchored, so addresses are pulled out of any surrounding text and
         ' duplicates are kept.
-        mc = Regex.Matches(input.Text, "[\w-\.]+@([\w-]+\.)+[\w-]{2,}", RegexOptions.IgnoreCase)
-        al = New ArrayList
+        Dim mc As MatchCollection = Regex.Matches(input.Text, "[\w-\.]+@([\w-]+\.)+[\w-]{2,}", RegexOptions.IgnoreCase)
+        Dim al As New ArrayList
         For Each m As Match In mc
             al.Add(m.Value)
         Next
-        sEmails = String.Join(", ", CType(al.ToArray(GetType(String)), String()))
-
-        Return sEmails
+        Return String.Join(", ", CType(al.ToArray(GetType(String)), String()))
     End Function
 End Class

@@ -30,8 +30,8 @@ Public Class DefaultMailAlert
         ' The shield only appears on a system-drawn button, so the style is set before the handle
         ' is read.
         button.FlatStyle = System.Windows.Forms.FlatStyle.System
-        ' The message value equals BCM_SETSHIELD; an lparam of 1 shows the shield.
-        Dim resp As UInteger = Win32.SendMessage(button.Handle, &H160C, 0, 1)
+        ' An lparam of 1 shows the shield.
+        Win32.SendMessage(button.Handle, Win32.BCM_SETSHIELD, 0, 1)
     End Sub
 
 End Class

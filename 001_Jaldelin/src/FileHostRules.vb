@@ -15,12 +15,9 @@ Public Class FileHostRules
 
     Private Sub refreshForm()
         chkRFileTypes.Checked = RunSettings.UserPolicy.CheckFileTypes
-        Dim ExcludedFileTypes As String
-        Dim tempBannedFileTypes As ArrayList = RunSettings.UserPolicy.BannedFileTypes
         ' Shown joined by "; ", which the OK handler's pattern splits again, so an unedited list
         ' saves unchanged.
-        ExcludedFileTypes = String.Join("; ", CType(tempBannedFileTypes.ToArray(GetType(String)), String()))
-        txtRFileTypes.Text = ExcludedFileTypes
+        txtRFileTypes.Text = String.Join("; ", CType(RunSettings.UserPolicy.BannedFileTypes.ToArray(GetType(String)), String()))
 
         chkRLookInside.Checked = RunSettings.UserPolicy.LookInsideArchives
         chkREncrypted.Checked = RunSettings.UserPolicy.AllowEncryptedZip
@@ -72,13 +69,13 @@ Public Class FileHostRules
             ' whitespace, a semicolon, a comma, a quote or a path-invalid character. For example,
             ' "exe; *.bat, .com" becomes ".bat;.com;".
             Dim BannedFileTypes As MatchCollection = Regex.Matches(txtRFileTypes.Text, "\.[^\\/\:\*\?\<\>\|\s;\[\]=\+"",]+", RegexOptions.IgnoreCase Or RegexOptions.Multiline)
-            Dim TmpStr As String = ""
-            For Each BFT As Match In BannedFileTypes
-                TmpStr += BFT.Value & ";"
+            Dim extensions As String = ""
+            For Each bannedType As Match In BannedFileTypes
+                extensions += bannedType.Value & ";"
             Next
             ' Saved with a trailing semicolon after each entry, or as an empty string when nothing
             ' matched.
-            RunSettings.UserPolicy.SetSettingValue("FileHost.BannedFileTypes", TmpStr)
+            RunSettings.UserPolicy.SetSettingValue("FileHost.BannedFileTypes", extensions)
             RunSettings.UserPolicy.SetSettingValue("FileHost.LookInsideArchives", chkRLookInside.Checked)
             RunSettings.UserPolicy.SetSettingValue("FileHost.AllowEncryptedZip", chkREncrypted.Checked)
             RunSettings.UserPolicy.SetSettingValue("FileHost.CheckAllSize", chkRAllAttachmentsExceed.Checked)

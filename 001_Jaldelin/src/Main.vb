@@ -78,8 +78,8 @@ Public Class Main
                 WriteLog("Launching clock check..")
                 ' CheckClock runs on a thread-pool thread while start-up continues; no result or
                 ' exception from it reaches this method.
-                Dim myThread As New checkClockDel(AddressOf CheckClock)
-                myThread.BeginInvoke(Nothing, Nothing)
+                Dim clockCheck As New checkClockDel(AddressOf CheckClock)
+                clockCheck.BeginInvoke(Nothing, Nothing)
 
                 If RunSettings.UseProxyAuthentication Then
                     Me.initialiseCrypto()
@@ -637,8 +637,8 @@ Public Class Main
 
     Private Sub FavouriteBasketClick(ByVal sender As Object, ByVal e As EventArgs)
         ' The cast relies on Add(text) on the drop-down creating menu items.
-        Dim m_Basket As ToolStripMenuItem = DirectCast(sender, ToolStripMenuItem)
-        Me.openBasket(m_Basket.Name)
+        Dim menuItem As ToolStripMenuItem = DirectCast(sender, ToolStripMenuItem)
+        Me.openBasket(menuItem.Name)
     End Sub
 
     Private Sub tsbRenameBasket_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbRenameBasket.Click

@@ -19,11 +19,9 @@ Namespace My
         End Sub
 
         Private Sub MyApplication_UnhandledException(ByVal sender As Object, ByVal e As Microsoft.VisualBasic.ApplicationServices.UnhandledExceptionEventArgs) Handles Me.UnhandledException
-            Dim tempmsg As String
-
             ' Kept before the Try so the last-resort message still has the text if logging or a
             ' dialog fails.
-            tempmsg = e.Exception.ToString
+            Dim fullMessage As String = e.Exception.ToString
 
             Try
                 WriteLog(LogLevels.Critical, e.Exception.ToString) 'Adds error to logfile
@@ -43,7 +41,7 @@ Namespace My
                     MessageBox.Show(My.Resources.ErrorOccurred, My.Resources.ErrorString, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End If
             Catch ex As Exception
-                MessageBox.Show(tempmsg, My.Resources.ErrorString, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show(fullMessage, My.Resources.ErrorString, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             ' Ends the message loop after any report.
